@@ -1,0 +1,20 @@
+Option Compare Text
+Namespace ProSimUtils
+Public Class clsRefuel
+
+    Private Shared NAME_CLASS As String = "REFUEL"
+
+    Private FuelConstant As Integer = 400 ' lb per seconds
+
+    Private myTCB As New System.Threading.TimerCallback(AddressOf RefuelAircraft)
+
+    Public Sub New()
+        Dim myTimer As New System.Threading.Timer(myTCB, Nothing, 0, 1000)
+    End Sub
+
+    Private Sub RefuelAircraft()
+
+    End Sub
+
+End Class
+End Namespace

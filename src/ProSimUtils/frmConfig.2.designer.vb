@@ -1,0 +1,69 @@
+Namespace ProSimUtils
+Partial Class frmConfig
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents cancelButton As System.Windows.Forms.Button
+    Friend WithEvents okButton As System.Windows.Forms.Button
+    Friend WithEvents mainTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents mainGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents configTabControl As System.Windows.Forms.TabControl
+    Friend WithEvents folderBrowserDialog As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents hoppieEnabledCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ivaoEnabledCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents acarsServerEnabledCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents prosimTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents prosimGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents prosimFolderLabel As System.Windows.Forms.Label
+    Friend WithEvents prosimFolderButton As System.Windows.Forms.Button
+    Friend WithEvents prosimFolderTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents prosimPortLabel As System.Windows.Forms.Label
+    Friend WithEvents prosimPortTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents prosimAddressLabel As System.Windows.Forms.Label
+    Friend WithEvents prosimAddressTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents toolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents ivapTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents cpdlcEnabledCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents vaEnabledCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents vatsimEnabledCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents topcatEnabledCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents fdrEnabledCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents prosimOptionsGroupBox As System.Windows.Forms.GroupBox
+    Private WithEvents syncDoorsCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents miscGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents hoppieTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents hoppieOptionsGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents hoppieGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents hoppiePollComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents hoppiePollLabel As System.Windows.Forms.Label
+    Friend WithEvents hoppieAddressLabel As System.Windows.Forms.Label
+    Friend WithEvents hoppieAddressTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents hoppieLogonTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents hoppieLogonLabel As System.Windows.Forms.Label
+    Friend WithEvents logLevelGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents logLevelComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents logLevelLabel As System.Windows.Forms.Label
+    Friend WithEvents hoppieFeaturesGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents hoppieAdscEnabledCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents hoppieAcceptPosReqCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents hoppiePosReqAutoRespCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents acarsServerTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents acarsGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents acarsPortLabel As System.Windows.Forms.Label
+    Friend WithEvents acarsPortTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents acarsSendGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents acarsCheckBox12 As System.Windows.Forms.CheckBox
+    Friend WithEvents acarsCheckBox11 As System.Windows.Forms.CheckBox
+    Friend WithEvents hoppieIdentLabel As System.Windows.Forms.Label
+    Friend WithEvents hoppieIdentComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents saveWindowGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents checkBox6 As System.Windows.Forms.CheckBox
+    Friend WithEvents saveWindowPosCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents warnWhenCloseCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents startMinimizedCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents vaTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents vaGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents cduOffsetLabel As System.Windows.Forms.Label
+    Friend WithEvents cduOffsetTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents topcatTabPage As System.Windows.Forms.TabPage
+End Class
+End Namespace

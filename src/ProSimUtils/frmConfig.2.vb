@@ -1,0 +1,69 @@
+Namespace ProSimUtils
+Partial Public Class frmConfig
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents todLabel As System.Windows.Forms.Label
+    Friend WithEvents wbComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents vaServiceGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents getMyServiceLabel As System.Windows.Forms.Label
+    Friend WithEvents getMyServicePathTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents pilotIdLabel As System.Windows.Forms.Label
+    Friend WithEvents pilotIdTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents ivapMtlLabel As System.Windows.Forms.Label
+    Friend WithEvents ivapMtlTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents mcduApplicationCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents topcatOptionsGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents flightPathLabel As System.Windows.Forms.Label
+    Friend WithEvents getFlightPathTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents getFlightLabel As System.Windows.Forms.Label
+    Friend WithEvents vaPathLabel As System.Windows.Forms.Label
+    Friend WithEvents ivaoGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents ivaoVidLabel As System.Windows.Forms.Label
+    Friend WithEvents ivaoVidTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents vatsimCidLabel As System.Windows.Forms.Label
+    Friend WithEvents vatsimCidTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents atisGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents atisSourceLabel As System.Windows.Forms.Label
+    Friend WithEvents atisSourceComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents serverGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents appPortLabel As System.Windows.Forms.Label
+    Friend WithEvents appPortTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents httpPortLabel As System.Windows.Forms.Label
+    Friend WithEvents httpPortTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents serverIpLabel As System.Windows.Forms.Label
+    Friend WithEvents serverIpComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents printerTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents printerFontGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents fontSizeLabel As System.Windows.Forms.Label
+    Friend WithEvents fontSizeTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents fontNameLabel As System.Windows.Forms.Label
+    Friend WithEvents printerDeviceGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents printerComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents printerLabel As System.Windows.Forms.Label
+    Friend WithEvents printerColumnsTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents columnsLabel As System.Windows.Forms.Label
+    Friend WithEvents printerEnabledCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents fontLabel As System.Windows.Forms.Label
+    Friend WithEvents fontDialog As System.Windows.Forms.FontDialog
+    Friend WithEvents fontButton As System.Windows.Forms.Button
+    Friend WithEvents fontNameTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents fontStyleTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents marginsGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents marginLeftLabel As System.Windows.Forms.Label
+    Friend WithEvents marginTopLabel As System.Windows.Forms.Label
+    Friend WithEvents marginTopNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents marginLeftNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents pfpxEnabledCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents pfpxTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents pfpxGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents timeFrameLabel As System.Windows.Forms.Label
+    Friend WithEvents beforeLabel As System.Windows.Forms.Label
+    Friend WithEvents afterLabel As System.Windows.Forms.Label
+    Friend WithEvents timeFrameAfterComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents timeFrameBeforeComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents dataFolderBrowseButton As System.Windows.Forms.Button
+    Friend WithEvents dataFolderLabel As System.Windows.Forms.Label
+    Friend WithEvents dataFolderTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents pfpxSourceLabel As System.Windows.Forms.Label
+End Class
+End Namespace

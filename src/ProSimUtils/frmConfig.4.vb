@@ -1,0 +1,141 @@
+Option Compare Text
+Imports System.IO
+Imports ProSim
+Imports FSUIPC
+
+Namespace ProSimUtils
+Partial Public Class frmConfig
+    Inherits System.Windows.Forms.Form
+
+    'INITIALIZE COMBOS WITH ACCEPTED VALUES
+    Private Sub PopulateNetworkLists()
+        LanguageSelector.Items.Clear()
+
+        'SET AVAILABLE STATUS COMBOS WITH OPTIONS BASED ON SYSTEM CONFIGURATION IN .INI FILE
+        Dim atcs As ArrayList
+        Dim atcs2, acars2, msgcons2, msgcons As ArrayList
+
+        'define available sources based on configuration
+        atcs = New ArrayList
+        atcs.Add("Online")
+        atcs.Add("ActiveSky")
+        If mySYS.config.hx("General.IVAOEnabled") Then atcs.Add("IVAO")
+        If mySYS.config.hx("General.VATSIMEnabled") Then atcs.Add("VATSIM")
+        LanguageSelector.DataSource = atcs
+
+        'ACARS MODULE USERS
+        acars2 = New ArrayList
+        If mySYS.config.hx("General.VAEnabled") Then acars2.Add("VA")
+        If mySYS.config.hx("General.HOPPIEEnabled") Then acars2.Add("HOPPIE")
+        If mySYS.config.hx("General.IVAOEnabled") Then acars2.Add("IVAO")
+        If mySYS.config.hx("General.VATSIMEnabled") Then acars2.Add("VATSIM")
+        If mySYS.config.hx("General.PFPXEnabled") Then acars2.Add("PFPX")
+        FontSelector.DataSource = acars2
+
+        atcs2 = New ArrayList
+        If mySYS.config.hx("General.HOPPIEEnabled") Then atcs2.Add("HOPPIE")
+        If mySYS.config.hx("General.PFPXEnabled") Then atcs2.Add("PFPX")
+        ComboBox03.DataSource = atcs2
+
+        'cboWarningsMessageTarget
+        msgcons2 = New ArrayList
+        If mySYS.config.hx("General.HOPPIEEnabled") Then msgcons2.Add("HOPPIE")
+        If mySYS.config.hx("General.TOPCATEnabled") Then msgcons2.Add("TOPCAT")
+        cboWarningsMessageTarget.DataSource = msgcons2
+
+        msgcons = New ArrayList
+        'Initialize METAR Source combo
+        msgcons.Add("WEATHER")
+        If mySYS.config.hx("General.VATSIMEnabled") Then msgcons.Add("VATSIM")
+        If mySYS.config.hx("General.IVAOEnabled") Then msgcons.Add("IVAO")
+        cmbCat3AlertMessagesTarget.DataSource = msgcons
+
+        Dim pll As ArrayList
+        pll = New ArrayList
+        pll.Add("SELF")
+        If mySYS.config.hx("General.HOPPIEEnabled") Then pll.Add("HOPPIE")
+        If mySYS.config.hx("General.VATSIMEnabled") Then pll.Add("VATSIM")
+        If mySYS.config.hx("General.IVAOEnabled") Then pll.Add("IVAO")
+        AcarsSourceCld.DataSource = pll
+
+        Dim acarsll As ArrayList
+        acarsll = New ArrayList
+        If mySYS.config.hx("General.HOPPIEEnabled") Then acarsll.Add("HOPPIE")
+        If mySYS.config.hx("IVAO.IVAPEnabled") Then acarsll.Add("IVAO")
+        If mySYS.config.hx("VATSIM.ClientEnabled") Then acarsll.Add("VATSIM")
+        CpdlcSourceCombo.DataSource = acarsll
+    End Sub
+
+    Private Sub OnEnabledCheckChanged(sender As Object, e As EventArgs)
+        cmbAto.Enabled = HighlightSelectionCheck.Checked
+    End Sub
+
+    Private Sub OnDependentCheckChanged(sender As Object, e As EventArgs)
+        CpdlcSourceCombo.Enabled = FourthCheckBox.Checked
+        CpdlcStyleCombo.Enabled = FourthCheckBox.Checked
+    End Sub
+
+    Private Sub btnChangeACARSFont_Click(sender As Object, e As EventArgs)
+        Dim style As System.Drawing.FontStyle
+        Try
+            Select Case mySYS.config.hx("ACARS.FontSize")
+                Case 1
+                    style = FontStyle.Bold
+                Case 2
+                    style = FontStyle.Italic
+                Case 4
+                    style = FontStyle.Underline
+                Case 8
+                    style = FontStyle.Strikeout
+                Case Else
+                    style = FontStyle.Regular
+            End Select
+
+            FontDialog44.Font = New System.Drawing.Font(mySYS.config.hx("ACARS.FontName").ToString(), Convert.ToSingle(mySYS.config.hx("ACARS.FontSize")), style)
+            FontDialog44.ShowEffects = False
+            FontDialog44.AllowScriptChange = False
+            If (FontDialog44.ShowDialog() <> Windows.Forms.DialogResult.Cancel) Then
+                lblACARSFontName.Text = FontDialog44.Font.Name
+                lblACARSFontSize.Text = FontDialog44.Font.Size
+                TextBox47.Text = FontDialog44.Font.Style
+            End If
+
+        Catch ex As Exception
+            MsgBox("Error opening font dialog!" & ex.ToString())
+            mySYS.log.addlog("Could not open font dialog: " & ex.ToString(), clsLog.Level.FATAL, "SYSTEM")
+        End Try
+    End Sub
+
+    Private Sub OnSectionCheckChanged(sender As Object, e As EventArgs)
+        UpdateSectionState()
+    End Sub
+
+    Private Sub UpdateSectionState()
+        Dim enabled As Boolean = CheckBox42.Checked
+        ComboBox38.Visible = enabled
+        GroupBox37.Enabled = enabled
+        cmbLoadsheetModule.Enabled = enabled
+        txtAutoLoadsheetPort.Enabled = enabled
+    End Sub
+
+    Private Sub SaveAndReloadConfig()
+        'save current form status and object values
+        mySYS.config.updateConfigurationDictionary(Me)
+
+        'save changes
+        mySYS.config.saveConfig()
+
+        'reload config back to program variable
+        mySYS.config.reloadConfig()
+    End Sub
+
+    Private Sub OnSelectedIndexChanged(sender As Object, e As EventArgs)
+        SecondTextBox.Text = ProfileSelector.SelectedIndex
+    End Sub
+
+    Private Sub OnMirrorCheckChanged(sender As Object, e As EventArgs)
+        ShowLegendCheck.Checked = Not ShowGridCheck.Checked
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,50 @@
+Namespace ProSimUtils
+Public Class frmOverlay
+    Public Enum WARN_COLOR
+        AMBER
+        RED
+        YELLOW
+        GREEN
+        BLUE
+    End Enum
+    Public Sub New()
+
+        Me.SetStyle(System.Windows.Forms.ControlStyles.SupportsTransparentBackColor, True)
+        Me.BackColor = System.Drawing.Color.Transparent
+        ' Llamada necesaria para el diseñador.
+        InitializeComponent()
+
+        ' Agregue cualquier inicialización después de la llamada a InitializeComponent().
+        FormBorderStyle = Windows.Forms.FormBorderStyle.None
+        Me.TransparencyKey = System.Drawing.Color.Black
+
+    End Sub
+
+
+    Sub drawText(ByVal drawString As String, ByVal x As Single, ByVal y As Single)
+        'Create a new font.
+        Dim drawFont As New Font("Arial", 10)
+        'Create a new brush.
+        Dim drawBrush As New SolidBrush(Color.Yellow)
+
+        Dim drawFormat As New StringFormat()
+        Dim formGraphics As Graphics = Me.CreateGraphics()
+        formGraphics.Clear(Color.Black)
+        formGraphics.DrawString(drawString.ToUpper, drawFont, drawBrush, x, y, drawFormat)
+        drawFont.Dispose()
+        drawBrush.Dispose()
+        formGraphics.Dispose()
+
+    End Sub
+
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        drawText(TextBox1.Text, CMDBRIDGE.INREWrapper.x, CMDBRIDGE.INREWrapper.y)
+    End Sub
+
+    Private Sub frmOverlay_Load(sender As Object, e As EventArgs) Handles Me.Load
+        Me.Width = 916
+        Me.Height = 489
+        Me.Location = New System.Drawing.Point(-1, 4)
+    End Sub
+End Class
+End Namespace
