@@ -50,7 +50,7 @@ Module AcarsInstaller
             'dump success message
             If isExtracted And isDone Then
                 msg = "ACARS Files installation and configuration completed!"
-                If mySYS.prosim.Info.status = clsProsim.Status.Started Then
+                If mySYS.prosim.Info.status = mdlUtils.STATUS.OK Then
                     msg &= vbCrLf & "Restart ProSim to make changes effective."
                 End If
                 MsgBox(msg, MsgBoxStyle.Information, _installTag)

@@ -17,7 +17,7 @@ Friend NotInheritable Class AppSettings2
 
     <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
     Private Shared Sub AutoSaveSettings(ByVal sender As Global.System.Object, ByVal e As Global.System.EventArgs)
-        If MyServices.Application.SaveMySettingsOnExit Then
+        If My.Application.SaveMySettingsOnExit Then
             SettingsAccess.Settings.Save()
         End If
     End Sub
@@ -28,7 +28,7 @@ Friend NotInheritable Class AppSettings2
             If Not addedHandler Then
                 SyncLock addedHandlerLockObject
                     If Not addedHandler Then
-                        AddHandler MyServices.Application.Shutdown, AddressOf AutoSaveSettings
+                        AddHandler My.Application.Shutdown, AddressOf AutoSaveSettings
                         addedHandler = True
                     End If
                 End SyncLock

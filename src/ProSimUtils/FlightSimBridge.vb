@@ -91,7 +91,7 @@ Partial Public Class FlightSimBridge
     Private Sub createMonitorOffsets()
 
         Try
-            Dim monitorFile As String = App.ApplicationLoader._configPath & "\monitorOffset.xml"
+            Dim monitorFile As String = Acars.ApplicationLoader._configPath & "\monitorOffset.xml"
             If IO.File.Exists(monitorFile) = True Then
 
             End If
@@ -271,19 +271,19 @@ Partial Public Class FlightSimBridge
             If pauseSwitch.Value = 1 Or slewState.Value = 1 Then
                 Info.message = "PAUSE OR SLEW"
                 Info.status = 1
-                status.messages.set(201)
+                mySYS.status.messages.AddId(201)
             Else
 
                 If pauseSwitch.Value = 0 And slewState.Value = 0 Then
                     Info.status = 0
                     Info.message = ""
-                    status.messages.unset(201)
-                    status.messages.unset(250)
+                    mySYS.status.messages.unset(201)
+                    mySYS.status.messages.unset(250)
                 Else
                     Info.status = 2
                     Info.message = "DISCONNECTED"
 
-                    status.messages.set(250)
+                    mySYS.status.messages.AddId(250)
                 End If
             End If
 
@@ -302,7 +302,7 @@ Partial Public Class FlightSimBridge
         If Not Info.status = 2 Then log.addlog("Closing FSUIPC connection!", clsLog.Level.INFO, _classString)
 
         Info.status = 2
-        status.messages.set(250)
+        mySYS.status.messages.AddId(250)
 
         FSUIPCConnection.Close()
 

@@ -56,7 +56,7 @@ Public Class PfpxService
                     mySYS.log.addlog("Schedules.txt file NOT FOUND on (" & mySYS.config.hx("PFPX.DataFolder") & ")! Disabling module...", clsLog.Level.ERROR, moduleName)
                     Info.message = "PFPX FOLDER ERR"
                     Info.status = 2
-                    mySYS.status.messages.set(781)
+                    mySYS.status.messages.AddId(781)
                 End If
             Else
                 Me.Finalize()
@@ -438,7 +438,7 @@ Public Class PfpxService
         Try
             mySYS.log.addlog("Calculating CG & Trim...", clsLog.Level.DEBUG, moduleName)
 
-            Dim wAndB As New clsWeightAndBalance(mySYS.Aircraft.weights.EW.Kilograms, mySYS.Aircraft.ewArm, mySYS.Aircraft.wing)
+            Dim wAndB As New clsWeightAndBalance(mySYS.Aircraft.weights.EmptyWeight.Kilograms, mySYS.Aircraft.ewArm, mySYS.Aircraft.wing)
 
             Dim zfw As New Weight
             zfw.Kilograms = pfpxVars("PFPX.FLIGHT.TOW")
@@ -1032,7 +1032,7 @@ Public Class PfpxService
                     DR = result(0)
                 Else
                     mySYS.log.addlog(String.Format("Airport {0} not found in PSU database", fly.Origin), clsLog.Level.ERROR, moduleName)
-                    mySYS.status.messages.set(712)
+                    mySYS.status.messages.AddId(712)
                     Continue For
                 End If
 
@@ -1046,7 +1046,7 @@ Public Class PfpxService
                     DR = result(0)
                 Else
                     mySYS.log.addlog(String.Format("Airport {0} not found in PSU database", fly.Destination), clsLog.Level.ERROR, moduleName)
-                    mySYS.status.messages.set(712)
+                    mySYS.status.messages.AddId(712)
                     Continue For
                 End If
 
@@ -1083,7 +1083,7 @@ Public Class PfpxService
         Catch ex As Exception
             mySYS.log.addlog("UNABLE TO LOAD SCHEDULES: " & ex.ToString, clsLog.Level.FATAL, moduleName)
             Info.status = 2
-            mySYS.status.messages.set(782)
+            mySYS.status.messages.AddId(782)
             Info.message = "SCHED FILE ERR"
             Return False
         End Try

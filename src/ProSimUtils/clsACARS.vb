@@ -1356,6 +1356,45 @@ Partial Public Class clsACARS
 
         Public customContent As String
 
+        ''' <summary>
+        ''' builds the message of the given label from its template and queues it for the ACARS server(s)
+        ''' </summary>
+        ''' <param name="lbl">The label (QA, QB, ...)</param>
+        Public Sub New(ByVal lbl As String)
+            Try
+                label = lbl
+                If Not validLabel(label) Then
+                    mySYS.log.addlog("Unknown ACARS message label: " & label, clsLog.Level.WARN, _module)
+                    Exit Sub
+                End If
+                msg = New _ACARSMSG(label)
+                content = replaceContent(templateOf(mySYS.config.ACARS.ACARSMessages, label))
+                msg.content = content
+                If mySYS.config.ACARS.send2server Then
+                    address = replaceAddress(mySYS.config.ACARS.serverAdress, msg)
+                    sendMsg(address)
+                End If
+                If CBool(mySYS.config.hx("ACARS.SendToCustomServer")) Then
+                    customMsg = New _ACARSMSG(label)
+                    customContent = replaceContent(templateOf(mySYS.config.ACARS.customACARSMessages, label))
+                    customMsg.content = customContent
+                    customAddress = replaceAddress(mySYS.config.hx("ACARS.CustomServerAddress"), customMsg)
+                    sendMsg(customAddress)
+                End If
+            Catch ex As Exception
+                mdlUtils.handleException(ex, _module, "ACARSMSG:New")
+            End Try
+        End Sub
+
+        Private Function templateOf(ByVal messages As clsConfig.mACARS._acarsMessages, ByVal label As String) As String
+            If Not IsNothing(messages.defaultMessages) Then
+                For Each lbl As String() In messages.defaultMessages
+                    If lbl(0) = label Then Return lbl(1)
+                Next
+            End If
+            Return ""
+        End Function
+
 
 #Region "validations"
         ''' <summary>
@@ -2060,7 +2099,7 @@ Partial Public Class clsACARS
                         Dim hpURL As String = ""
                         Dim hpResult As String = ""
 
-                        hpURL = "http://" & mySYS.config.hx("General.IP") & ":" & mySYS.config.hx("WWWPort") & "/hoppie?type=datareq&packet=IDENT.lsh"
+                        hpURL = "http://" & mySYS.config.hx("General.IP") & ":" & mySYS.config.hx("General.WWWPort") & "/hoppie?type=datareq&packet=IDENT.lsh"
 
                         hpResult = mdlUtils.getHTML(hpURL, True)
 

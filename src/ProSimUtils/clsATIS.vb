@@ -70,6 +70,32 @@ Public Class clsATIS
     End Structure
     Public TEMPLATE As _TEMPLATE
 
+    '   Load templates/atis/<icao>.xml into TEMPLATE
+    Public Function loadTemplate(ICAO As String) As Boolean
+        TEMPLATE = New _TEMPLATE(ICAO)
+        TEMPLATE.type = ""
+        Try
+            Dim doc As XDocument = XDocument.Load(templatePath & ICAO & ".xml")
+            TEMPLATE.type = If(doc.Root.@type, "default")
+            TEMPLATE.TERMINAL = templateSection(doc.Root.<terminal>)
+            TEMPLATE.ARRIVAL = templateSection(doc.Root.<arrival>)
+            TEMPLATE.DEPARTURE = templateSection(doc.Root.<departure>)
+            TEMPLATE.ENROUTE = templateSection(doc.Root.<enroute>)
+            Return True
+        Catch ex As Exception
+            mySYS.log.addlog("loadTemplate: Unable to load ATIS template (" & ICAO & ") -> " & ex.ToString, clsLog.Level.FATAL, hs)
+            Return False
+        End Try
+    End Function
+
+    Private Function templateSection(section As IEnumerable(Of XElement)) As _TEMPLATE.TemplateSection
+        Dim ts As New _TEMPLATE.TemplateSection
+        ts.format = If(section.<format>.Value, "")
+        ts.remarks = If(section.<remarks>.Value, "")
+        ts.rate = CInt(Val(section.<rate>.Value))
+        Return ts
+    End Function
+
     Public Enum VARS
         MALE
         FEMALE

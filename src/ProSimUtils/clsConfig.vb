@@ -643,6 +643,32 @@ Public Class clsConfig
         End Try
     End Function
 
+    'the names the callers read GetElementValue by; hx with a value sets it through SetElementValue
+    Friend Function hx(ByVal element As String, Optional ByVal value As String = Nothing) As Object
+        If IsNothing(value) Then Return GetElementValue(element)
+        Return SetElementValue(element, value).success
+    End Function
+    Default Friend ReadOnly Property item(ByVal element As String) As Object
+        Get
+            Return GetElementValue(element)
+        End Get
+    End Property
+    Friend Function Items(ByVal element As String) As Object
+        Return GetElementValue(element)
+    End Function
+    Friend Function data(ByVal element As String) As Object
+        Return GetElementValue(element)
+    End Function
+    Friend Function valueOf(ByVal element As String) As Object
+        Return GetElementValue(element)
+    End Function
+    Friend Function getKey(ByVal element As String) As Object
+        Return GetElementValue(element)
+    End Function
+    Friend Function settings(ByVal element As String) As Object
+        Return GetElementValue(element)
+    End Function
+
     Friend Function SetElementValue(ByVal element As String, ByVal value As String) As setConfigItemResult
 
         Dim c As cItem
@@ -960,7 +986,7 @@ Public Class clsConfig
         With str
             .AppendLine("<html>")
             .AppendLine("<head>")
-            .AppendLine(String.Format("<title>{0} - Config Editor</title>", Acars.ApplicationLoader._appName))
+            .AppendLine(String.Format("<title>{0} - Config Editor</title>", Global.Acars.ApplicationLoader._appName))
             .AppendLine(clsHTMLHelper.linkCSS("/css/prosimutils.css"))
             .AppendLine(clsHTMLHelper.linkCSS("/css/config.css"))
             .AppendLine(clsHTMLHelper.linkCSS("/css/jquery-ui.css"))

@@ -168,7 +168,7 @@ Public Class clsDatabase
 
         Catch ex As Exception
             log.addlog(ex.ToString, clsLog.Level.FATAL, _MODULE)
-            status.messages.set(9199)
+            mySYS.status.messages.AddId(9199)
         End Try
     End Sub
 
@@ -427,7 +427,7 @@ Public Class clsDatabase
 
             Catch ex As Exception
                 log.addlog(ex.ToString, clsLog.Level.FATAL, _MODULE)
-                status.messages.set(9199)
+                mySYS.status.messages.AddId(9199)
             End Try
 
         End Sub

@@ -708,15 +708,15 @@ Public Class clsHoppie
             Else
                 Select Case cpdlcResponse
                     Case "WU"
-                        cpdlcResponse = CpdlcService.CPDLCMessage.ResponseType.REQ_UNABLE
+                        cpdlcResponse = CpdlcService.CPDLCMessage.ResponseType.WU
                     Case "AN"
-                        cpdlcResponse = CpdlcService.CPDLCMessage.ResponseType.REQ_STANBY
+                        cpdlcResponse = CpdlcService.CPDLCMessage.ResponseType.AN
                     Case "R"
-                        cpdlcResponse = CpdlcService.CPDLCMessage.ResponseType.REQ_ROGER
+                        cpdlcResponse = CpdlcService.CPDLCMessage.ResponseType.R
                     Case "NE"
-                        cpdlcResponse = CpdlcService.CPDLCMessage.ResponseType.REQ_AFFIRMATIVE
+                        cpdlcResponse = CpdlcService.CPDLCMessage.ResponseType.NE
                     Case Else
-                        cpdlcResponse = CpdlcService.CPDLCMessage.ResponseType.REQ_AFFIRMATIVE
+                        cpdlcResponse = CpdlcService.CPDLCMessage.ResponseType.NE
                 End Select
                 cpdlcMessage.Response = cpdlcResponse
                 cpdlcMessage.Content = parsedMessage(5)

@@ -247,7 +247,7 @@ Public Class clsLandPerformance
             tpl = tpl.Replace("{RWYREQ}", lResult.distREQ)
             tpl = tpl.Replace("{RWYACT}", lResult.distACT)
             tpl = tpl.Replace("{MARGIN}", lResult.distMargin)
-            MLW = Math.Round(CDec(CInt(convert2local(myAircraft.weights.MLW.kg))))
+            MLW = Math.Round(CDec(CInt(convert2local(myAircraft.weights.MLW.Kilograms))))
             MLW = If(clsLandPerformance._THISISKG, MLW, Math.Round(Acars.AcarsUtils.KilogramsToPounds(MLW)))
             tpl = tpl.Replace("{MLW}", MLW)
 
@@ -309,7 +309,7 @@ Public Class clsLandPerformance
 
                     rinfo = " WINDDIR=" & _LInfo.winddir & " WINDSPEED=" & _LInfo.windspeed & " TEMP=" & _LInfo.temperature & " PRESSURE=" & _LInfo.pressure
 
-                    AC = " LDW=" & If(clsLandPerformance._THISISKG, _LInfo.LW, Acars.AcarsUtils.PoundsToKilograms(_LInfo.LW)) & " MAXLDW=" & myAircraft.weights.MLW.kg
+                    AC = " LDW=" & If(clsLandPerformance._THISISKG, _LInfo.LW, Acars.AcarsUtils.PoundsToKilograms(_LInfo.LW)) & " MAXLDW=" & myAircraft.weights.MLW.Kilograms
 
 
                     cghoption = " FLAPS=" & flaps & " AIRCOND=" & aircond & " ANTIICE=" & antiice & " CONTAMIN=" & rwyCond & " LDGMODE=" & landingmode
@@ -348,6 +348,11 @@ Public Class clsLandPerformance
         End Try
 
 
+    End Sub
+    Sub process()
+        lResult = New _LResult(result, _LInfo)
+        ' single line errors (no TOPCAT message line) are shown as they are
+        If Not lResult.OK AndAlso result IsNot Nothing AndAlso Not result.Contains(vbCr) Then lResult.errorMessage = result
     End Sub
 
 End Class

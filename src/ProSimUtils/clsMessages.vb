@@ -205,7 +205,7 @@ Public Class clsMessages
     ''' <summary>Main service processing task</summary>
     Public Overrides Sub ServiceTask()
         Try
-            If mySYS.prosim.Info.status <> ProsimHost.HostStatus.statusCrashed Then
+            If mySYS.prosim.Info.status <> mdlUtils.STATUS.FAIL Then
 
                 'Process uplink buffer
                 Me.processUplinkBuffer()

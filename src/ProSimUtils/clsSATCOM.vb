@@ -108,7 +108,7 @@ Public Class clsSATCOM
                 Return True
             Else
                 mySYS.log.addlog("SATCOM directory not found. Creating empty file.", clsLog.Level.ERROR, MODULE_NAME)
-                File.WriteAllText(dirFile, App.ResourceStrings.EmptyDirectoryText())
+                File.WriteAllText(dirFile, Acars.ResourceStrings.EmptyDirectoryText())
                 Return True
             End If
         Catch ex As Exception

@@ -31,7 +31,7 @@ Public Class clsTOPCAT
 
     Public Sub New()
 
-        Info.status = TOPCAT_STATUS.ERROR
+        Info.status = mdlUtils.STATUS.FAIL
         Info.reqVersion = "2.7.3.0"
         Info.message = ""
         Info.curVersion = ""
@@ -74,35 +74,35 @@ Public Class clsTOPCAT
                             If myAircraft.load(acftstr) Then
                                 LoadAircraftData(myAircraft.ID)
                                 Info.aircraft = acftstr.Split(vbTab)(1)
-                                Info.status = TOPCAT_STATUS.READY
+                                Info.status = mdlUtils.STATUS.OK
                                 '7) LOAD AIRCRAFT DEFINITION FILE
                                 loadAircraftDefinition(myAircraft.registration)
                             Else
                                 ' ERROR LOADING AIRCRAFT DATA
                                 mySYS.log.addlog("Error loading aircraft data!", clsLog.Level.ERROR, _classname)
                                 Info.message = "CANNOT LOAD AIRCRAFT"
-                                Info.status = TOPCAT_STATUS.ERROR
+                                Info.status = mdlUtils.STATUS.FAIL
                             End If
                         Else
                             mySYS.log.addlog("Incorrect AircraftType selected: " & _aircraftSelected, clsLog.Level.ERROR, _classname)
                             Info.aircraft = _aircraftSelected
                             Info.message = "INCORRECT AIRCRAFT"
-                            Info.status = TOPCAT_STATUS.NOTREADY
+                            Info.status = mdlUtils.STATUS.WARN
                         End If
                     Else
                         ' 5b) ERROR VERSION
                         mySYS.log.addlog("Incorrect TOPCAT version " & version & " detected.", clsLog.Level.ERROR, _classname)
                         Info.message = "INCORRECT VERSION" & vbNewLine & "Detected: " & version & vbNewLine & "Correct: " & Info.reqVersion
-                        Info.status = TOPCAT_STATUS.NOTREADY
+                        Info.status = mdlUtils.STATUS.WARN
                     End If
                 Else
                     ' 3a) ERROR EXECUTABLE
-                    Info.status = TOPCAT_STATUS.ERROR
+                    Info.status = mdlUtils.STATUS.FAIL
                     Info.message = "TOPCAT.EXE NOT FOUND"
                 End If
             Else
                 ' 2a) ERROR PATH
-                Info.status = TOPCAT_STATUS.ERROR
+                Info.status = mdlUtils.STATUS.FAIL
                 Info.message = "TOPCAT NOT INSTALLED"
             End If
         Else
@@ -331,7 +331,7 @@ Public Class clsTOPCAT
                 mySYS.log.addlog("TOPCAT Registry Key NOT Found.", clsLog.Level.ERROR, _classname)
                 Info.path = "C:\"
                 Info.message = "TOPCAT.exe not found!"
-                Info.status = TOPCAT_STATUS.ERROR
+                Info.status = mdlUtils.STATUS.FAIL
                 Return False
             End If
 
@@ -340,7 +340,7 @@ Public Class clsTOPCAT
             handleException(ex, _classname, "getPath: Error reading the Registry")
             Info.path = "C:\"
             Info.message = "ERROR READING REGISTRY"
-            Info.status = TOPCAT_STATUS.ERROR
+            Info.status = mdlUtils.STATUS.FAIL
             Return False
         End Try
 

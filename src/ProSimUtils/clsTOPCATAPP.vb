@@ -12,7 +12,7 @@ Public Class clsTOPCATAPP
 
     Public Shared ChildrenList As List(Of IntPtr) = New List(Of IntPtr)()
     Private topcatHandler As IntPtr
-    Private shellWindow As IntPtr = GetShellWindow()
+    Private shellWindow As IntPtr
 
 #Region "Private API "
     Private Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Long
@@ -48,7 +48,7 @@ Public Class clsTOPCATAPP
     Private Function EnumWindows(ByVal lParam As Integer) As IDictionary(Of IntPtr, String)
         mapOfWindow.Clear()
         lParamP = lParam
-
+        shellWindow = GetShellWindow()
         EnumWindows(AddressOf myEnumWindowsProcess, 0)
         Return mapOfWindow
 

@@ -39,5 +39,24 @@ Public Class clsTOPCATDatabase
     Public general As _general
     Private databasePath As String
 
+    Public Sub New(ByVal dbfile As String)
+        Dim header As String = ""
+        databasePath = dbfile
+        section = ""
+        Try
+            For Each li As String In System.IO.File.ReadAllLines(databasePath)
+                If li.Trim.StartsWith("[") Then
+                    header = li.Trim
+                ElseIf header = "[General]" Then
+                    section &= li.Trim & vbLf
+                End If
+            Next
+            general = New _general(section)
+        Catch ex As Exception
+            handleException(ex, "TOPCAT.DATABASE", "NEW")
+            general.status = False
+        End Try
+    End Sub
+
 End Class
 End Namespace

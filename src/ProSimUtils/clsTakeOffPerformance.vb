@@ -199,6 +199,11 @@ Public Class clsTakeOffPerformance
             result = "ERROR: UNKNOWN"
         End Try
     End Sub
+    Public Sub process()
+        TOres = New _TOresult(result, toInfo)
+        ' single line errors (no TOPCAT message line) are shown as they are
+        If Not TOres.OK AndAlso result IsNot Nothing AndAlso Not result.Contains(ControlChars.Cr) Then TOres.errorMessage = result
+    End Sub
     Dim TOres As _TOresult
     Public Structure _TOresult
         Public OK As Boolean

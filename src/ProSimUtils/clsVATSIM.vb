@@ -21,7 +21,7 @@ Public Class clsVATSIM
 
     Private Function getClosestStations() As Boolean
         Try
-            Dim comma As String = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
+            Dim comma As String = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
             Dim fileStatusTXT = temp & "\vatsim.whazzup.txt"
 
             ClosestStations.Clear()
@@ -43,9 +43,9 @@ Public Class clsVATSIM
                     If m.Success Then
                         Dim atc() As String = line.Split(":")
                         If atc(3) = "ATC" Then
-                            Dim clstr As String = atc(0) & " | " & atc(5).Replace(".", comma) & "|" & atc(6).Replace(".", comma) & "|" & fs.Airdata.lat & "|" & fs.Airdata.lon & " => " & Acars.AviationFormulas.GreatCircleDistance(atc(5).Replace(".", comma), atc(6).Replace(".", comma), fs.Airdata.lat.Replace(".", comma), fs.Airdata.lon.Replace(".", comma), Acars.AviationFormulas.DistanceUnit.nm)
+                            Dim clstr As String = atc(0) & " | " & atc(5).Replace(".", comma) & "|" & atc(6).Replace(".", comma) & "|" & fs.Airdata.lat & "|" & fs.Airdata.lon & " => " & Acars.AviationFormulas.GreatCircleDistance(atc(5).Replace(".", comma), atc(6).Replace(".", comma), fs.Airdata.lat.Replace(".", comma), fs.Airdata.lon.Replace(".", comma), Acars.AviationFormulas.DistanceUnit.NauticalMiles)
                             log.addlog("ONLINE STATION: " & clstr, clsLog.Level.DEBUG, _name)
-                            If Acars.AviationFormulas.GreatCircleDistance(atc(5).Replace(".", comma), atc(6).Replace(".", comma), fs.Airdata.lat.Replace(".", comma), fs.Airdata.lon.Replace(".", comma), Acars.AviationFormulas.DistanceUnit.nm) < rDistance(m.Groups(3).Value) Then
+                            If Acars.AviationFormulas.GreatCircleDistance(atc(5).Replace(".", comma), atc(6).Replace(".", comma), fs.Airdata.lat.Replace(".", comma), fs.Airdata.lon.Replace(".", comma), Acars.AviationFormulas.DistanceUnit.NauticalMiles) < rDistance(m.Groups(3).Value) Then
                                 ClosestStations.Add(m.Groups(0).Value.Replace("_", "."), {atc(4)})
                             End If
                         End If
@@ -112,7 +112,7 @@ Public Class clsVATSIM
 
     Public Sub thread_loadWhazzupFile()
         Try
-            Acars.MyServices.Computer.Network.DownloadFile(Info.whazzupPath, temp & "\vatsim.whazzup_", "", "", False, 30000, True)
+            My.Computer.Network.DownloadFile(Info.whazzupPath, temp & "\vatsim.whazzup_", "", "", False, 30000, True)
             System.Threading.Thread.Sleep(100)
             If IO.File.Exists(temp & "\vatsim.whazzup_") Then
                 IO.File.Copy(temp & "\vatsim.whazzup_", temp & "\vatsim.whazzup.txt", True)
@@ -163,7 +163,7 @@ Public Class clsVATSIM
             End If
 
             log.addlog("Downloading VATSIM status.txt...", clsLog.Level.INFO, _name)
-            Acars.MyServices.Computer.Network.DownloadFile(config.valueOf("VATSIM.StatusAddress"), temp & "\vatsim.status.txt", "", "", False, 10000, True)
+            My.Computer.Network.DownloadFile(config.valueOf("VATSIM.StatusAddress"), temp & "\vatsim.status.txt", "", "", False, 10000, True)
             Dim mySR As New IO.StreamReader(temp & "\vatsim.status.txt")
             Dim content As String = mySR.ReadToEnd()
             mySR.Close()
@@ -241,14 +241,14 @@ Public Class clsVATSIM
             If prosim.saveRouteToCompanyRoutes(routeString) Then
                 Thread.Sleep(5000)
                 Select Case prosim.validateRoute()
-                    Case ROUTE_VALIDATION_RESULT.OK
+                    Case 0
                         Return "0" & routeString
-                    Case ROUTE_VALIDATION_RESULT.INVALID
+                    Case 1
                         'try to submit just origin and destination instead of full route
                         'this is because some route in whazzup are filled even with random waypoints
                         log.addlog("Invalid waypoints found. Reloading just Origin and Destination", clsLog.Level.WARN, _name)
                         If Not small Then Return getRoute(FlightID, True)
-                    Case ROUTE_VALIDATION_RESULT.NOTFOUND
+                    Case 2
                         log.addlog("Route not found", clsLog.Level.WARN, _name)
                         Return "2ROUTE NOT FOUND"
                 End Select
@@ -364,7 +364,7 @@ Public Class clsVATSIM
             Thread.Sleep(2000)
             loadWhazzupFile()
             Thread.Sleep(5000)
-            If fs.Info.status = FSUIPC_CONNECTION_STATUS.OK And config.valueOf("CPDLC.Source") = "VATSIM" Then getClosestStations()
+            If fs.Info.status = 0 And config.valueOf("CPDLC.Source") = "VATSIM" Then getClosestStations()
         Catch ex As Exception
             log.addlog(ex.ToString, clsLog.Level.FATAL, _name)
             Exit Sub

@@ -141,15 +141,15 @@ Namespace ProSimUtils
                     System.Threading.Thread.Sleep(5000)
 
                     Select Case mySYS.prosim.validateRoute()
-                        Case clsProsim.routeValidationResult.OK
+                        Case 0
                             mySYS.log.addlog("Route OK", clsLog.Level.VERB, zr)
                             'route no error code
                             Return "0" & route
-                        Case clsProsim.routeValidationResult.INVALID_WAYPOINTS
+                        Case 1
                             mySYS.log.addlog("Invalid waypoints found. Reloading just Origin and Destination", clsLog.Level.WARN, zr)
                             'find origin/destination only route
                             Return getRoute(FlightID, True)
-                        Case clsProsim.routeValidationResult.ROUTE_NOT_FOUND
+                        Case 2
                             mySYS.log.addlog("Route not found", clsLog.Level.WARN, zr)
                             Return "2ROUTE NOT FOUND"
                     End Select

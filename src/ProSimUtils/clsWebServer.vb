@@ -313,7 +313,7 @@ Public Class clsWebServer
                             response.ResponseString = "VATSIM Client sub-module disabled"
                         End If
                     Case "prosim"
-                        response = prosim.ProcessHTTPRequest(reqUri)
+                        response = mySYS.prosim.ProcessHTTPRequest(reqUri)
 
                     Case "config"
                         response = config.ProcessHTTPRequest(reqUri)
@@ -328,10 +328,10 @@ Public Class clsWebServer
                         response.ResponseString = ADSC.processHTTPRequest(_sRequest)
 
                     Case "acars"
-                        response.ResponseString = ACARS.ProcessHTTPRequest(reqUri)
+                        response.ResponseString = mySYS.ACARS.ProcessHTTPRequest(reqUri)
 
                     Case "printer"
-                        response.ResponseString = ACARS.printer.ProcessHTTPRequest(reqUri)
+                        response.ResponseString = mySYS.ACARS.printer.ProcessHTTPRequest(reqUri)
 
                     Case "topcat"
                         response.ResponseString = TOPCAT.ProcessHTTPRequest(reqUri)
@@ -426,7 +426,7 @@ Public Class clsWebServer
 
                     Case "virtualpaper"
                         If CBool(config.data("Advanced.EnableVirtualPrinter")) = True Then
-                            response.ResponseString = clsHTMLHelper.fromArray(acars.printer.virtualPrinter.paper.ToArray, "paper", "line")
+                            response.ResponseString = clsHTMLHelper.fromArray(mySYS.ACARS.printer.virtualPrinter.paper.ToArray, "paper", "line")
                         Else : response.ResponseString = "VIRTUAL PRINTER DISABLED"
                         End If
                         _logCalls = False
@@ -481,7 +481,7 @@ Public Class clsWebServer
                 .AppendLine(String.Format("<title>{0} {1}</title>", ApplicationLoader._appName, config.version.longVersion))
                 .AppendLine("</head>")
                 .AppendLine("<body style=""font-family: sans-serif;"">")
-                .AppendLine(msgTable("STATUS", status.messages))
+                .AppendLine(msgTable("STATUS", mySYS.status.messages))
                 .AppendLine("</body>")
                 .AppendLine("</html>")
             End With
@@ -503,10 +503,10 @@ Public Class clsWebServer
             For Each _item As Integer In imessages.items
                 sb.AppendLine("<tr><td colspan=""2"">&nbsp;</td></tr>")
                 sb.AppendLine(String.Format("<tr><th>{0}</th><td>{1}</td></tr>", "ID", _item))
-                sb.AppendLine(String.Format("<tr><th>{0}</th><td>{1}</td></tr>", (("Type")), status.applicationMessages(_item).type))
-                sb.AppendLine(String.Format("<tr><th>{0}</th><td>{1}</td></tr>", ("Message"), status.applicationMessages(_item).message))
-                sb.AppendLine(String.Format("<tr><th>{0}</th><td>{1}</td></tr>", ("Description"), status.applicationMessages(_item).description))
-                sb.AppendLine(String.Format("<tr><th>{0}</th><td>{1}</td></tr>", ("To Clear"), status.applicationMessages(_item).clear))
+                sb.AppendLine(String.Format("<tr><th>{0}</th><td>{1}</td></tr>", (("Type")), mySYS.status.applicationMessages(_item).type))
+                sb.AppendLine(String.Format("<tr><th>{0}</th><td>{1}</td></tr>", ("Message"), mySYS.status.applicationMessages(_item).message))
+                sb.AppendLine(String.Format("<tr><th>{0}</th><td>{1}</td></tr>", ("Description"), mySYS.status.applicationMessages(_item).description))
+                sb.AppendLine(String.Format("<tr><th>{0}</th><td>{1}</td></tr>", ("To Clear"), mySYS.status.applicationMessages(_item).clear))
             Next
 
         End If
@@ -618,22 +618,22 @@ Public Class clsWebServer
                     _fs &= "FS FOUND: " & fs.Info.FS & "(FSUIPC: " & fs.Info.FSUIPC & ")" & vbNewLine
             End Select
 
-            Select Case prosim.Info.status
+            Select Case mySYS.prosim.Info.status
                 Case 2
                     _fs &= "PROSIM NOT FOUND!" & vbNewLine
                 Case 1
-                    _fs &= "PROSIM PROBLEM: " & prosim.Info.message & vbNewLine
+                    _fs &= "PROSIM PROBLEM: " & mySYS.prosim.Info.message & vbNewLine
                 Case 0
-                    _fs &= "PROSIM FOUND: " & prosim.Info.version & vbNewLine
+                    _fs &= "PROSIM FOUND: " & mySYS.prosim.Info.version & vbNewLine
             End Select
 
-            _fs &= "Current OOOI: " & ACARS.OOOI.current & vbNewLine
-            _fs &= "OUT: " & ACARS.VARS._OUT & vbNewLine
-            _fs &= "OFF: " & ACARS.VARS._OFF & vbNewLine
-            _fs &= "ON: " & ACARS.VARS._ON & vbNewLine
-            _fs &= "IN: " & ACARS.VARS._IN & vbNewLine
+            _fs &= "Current OOOI: " & mySYS.ACARS.OOOI.current & vbNewLine
+            _fs &= "OUT: " & mySYS.ACARS.VARS._OUT & vbNewLine
+            _fs &= "OFF: " & mySYS.ACARS.VARS._OFF & vbNewLine
+            _fs &= "ON: " & mySYS.ACARS.VARS._ON & vbNewLine
+            _fs &= "IN: " & mySYS.ACARS.VARS._IN & vbNewLine
             _fs &= vbNewLine
-            _fs &= "ETA: " & ACARS.VARS._ETA & vbNewLine
+            _fs &= "ETA: " & mySYS.ACARS.VARS._ETA & vbNewLine
             _fs &= "FOB: " & fs.aircraft.weights.FUEL.toKg & "Kg" & vbNewLine
 
 
@@ -703,7 +703,7 @@ Public Class clsWebServer
             _r &= "</table>" & vbNewLine
         Catch ex As Exception
             log.addlog("Unable to create table: " & ex.Message, clsLog.Level.ERROR, LOGMODULE)
-            debug.WriteToErrorLog(ex.Message, ex.ToString, LOGMODULE)
+            mySYS.debug.WriteToErrorLog(ex.Message, ex.ToString, LOGMODULE)
             _r = ex.ToString
         End Try
 
@@ -814,7 +814,7 @@ Public Class clsWebServer
     Public Sub sendModuleStatus()
         Try
             'SEND STATUS
-            If prosim.Info.status <> 2 Then
+            If mySYS.prosim.Info.status <> 2 Then
                 Dim ModuleSTR As String
                 ModuleSTR = getModuleStatus()
                 log.addlog("Sending STATUS: " & ModuleSTR, clsLog.Level.INFO, LOGMODULE)

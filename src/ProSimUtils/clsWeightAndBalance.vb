@@ -46,7 +46,7 @@ Public Class clsWeightAndBalance
     ''' <returns>CG in %</returns>
     ''' <remarks></remarks>
     Public Function calculateCG() As Double
-        Return mySYS.prosim.CG.value
+        Return mySYS.prosim.MeanAeroChord.value
     End Function
 
 #Region "trim calulations"

@@ -4,26 +4,6 @@ Namespace ProSimUtils
 Partial Public Class frmConfig
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents AcarsSourceCld As System.Windows.Forms.ComboBox
-    Friend WithEvents CpdlcTab As System.Windows.Forms.TabPage
-    Friend WithEvents CpdlcSourceLabel As System.Windows.Forms.Label
-    Friend WithEvents CpdlcSourceCombo As System.Windows.Forms.ComboBox
-    Friend WithEvents CpdlcStyleLabel As System.Windows.Forms.Label
-    Friend WithEvents CpdlcStyleCombo As System.Windows.Forms.ComboBox
-    Friend WithEvents CpdlcLabel As System.Windows.Forms.Label
-    Friend WithEvents CpdlcTextBox1 As System.Windows.Forms.TextBox
-    Friend WithEvents CpdlcSecondLabel As System.Windows.Forms.Label
-    Friend WithEvents CpdlcTextBox2 As System.Windows.Forms.TextBox
-    Friend WithEvents WbTab As System.Windows.Forms.TabPage
-    Friend WithEvents WbGroup As System.Windows.Forms.GroupBox
-    Friend WithEvents WbLabel3 As System.Windows.Forms.Label
-    Friend WithEvents WbLabel2 As System.Windows.Forms.Label
-    Friend WithEvents WbLabel1 As System.Windows.Forms.Label
-    Friend WithEvents FifthTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents FourthTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents ThirdTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents SourceGroup As System.Windows.Forms.GroupBox
-
     ''' <summary>All done, close up shop.</summary>
     Private Sub OnCancelClicked(sender As System.Object, e As System.EventArgs)
         Me.Hide()
@@ -59,7 +39,7 @@ Partial Public Class frmConfig
             Dim configSaveCheckCode As String = ""
             configSaveCheckCode = configSaveCheckCode & If(FirstCheckBox.Checked, "1", "0")
             configSaveCheckCode = configSaveCheckCode & If(SecondCheckBox.Checked, "1", "0")
-            configSaveCheckCode = configSaveCheckCode & If(General_TOPCATEnabled.Checked, "1", "0")
+            configSaveCheckCode = configSaveCheckCode & If(SeventhCheckBox.Checked, "1", "0")
             configSaveCheckCode = configSaveCheckCode & If(SixthCheckBox.Checked, "1", "0")
             configSaveCheckCode = configSaveCheckCode & If(FourthCheckBox.Checked, "1", "0")
             configSaveCheckCode = configSaveCheckCode & If(EnableLoggingCheck.Checked, "1", "0")
@@ -125,9 +105,9 @@ Partial Public Class frmConfig
             'set tooltips
             With MainToolTip
                 .SetToolTip(FirstCheckBox, "Check to enable Hoppie Module")
-                .SetToolTip(General_configACARSEnableServer, "Check to enable ACARS server")
+                .SetToolTip(ThirdCheckBox, "Check to enable ACARS server")
                 .SetToolTip(SecondCheckBox, "Check to enable IVAP Module")
-                .SetToolTip(General_TOPCATEnabled, "Check to enable TOPCAT Module")
+                .SetToolTip(SeventhCheckBox, "Check to enable TOPCAT Module")
                 .SetToolTip(NinthCheckBox, "Sync Prosim doors with FS doors")
             End With
 
@@ -146,7 +126,7 @@ Partial Public Class frmConfig
 
             'populate data communications medium
             For Each comMedium As String In mySYS.config.ACARS.dataComList
-                cboACARSPrimarySource.Items.Add(comMedium)
+                ScaleSelector.Items.Add(comMedium)
             Next
 
             'enable PHP URL
@@ -169,14 +149,14 @@ Partial Public Class frmConfig
 
             'disable/remove IVAO tab
             If Not mySYS.config.hx("General.IVAOEnabled") Then
-                MainTabControl.TabPages.Remove(tabIVAO)
+                MainTabControl.TabPages.Remove(ThirdTabPage)
             End If
 
             'enable IVAP TAB
             If mySYS.config.hx("IVAO.IVAPEnabled") Then
-                tabIVAP.Enabled = True
+                ThirdTabPage.Enabled = True
             Else
-                tabIVAP.Enabled = False
+                ThirdTabPage.Enabled = False
             End If
 
             'disable/remove VATSIM tab
@@ -200,7 +180,7 @@ Partial Public Class frmConfig
                 Dim curTPath As String = mySYS.TOPCAT.Info.path
 
                 'set topcat path textbox
-                txtTOPCATPath.Text = curTPath
+                SettingsInput.Text = curTPath
 
                 'check topcat ver
                 CheckTopcatVersion(curTPath)
@@ -238,7 +218,7 @@ Partial Public Class frmConfig
 
             'set the aircraft type... this is a bit of a faff. cbo works index from '0'... 0 doesn't exist in ACFT.XML file 
             'and so we have to work from a negative, we'll force it to '-1' if -1 or ""
-            ProfileSelector.SelectedIndex = If(CpdlcTextBox2.Text = "", -1, CpdlcTextBox2.Text)
+            ProfileSelector.SelectedIndex = If(SecondTextBox.Text = "", -1, SecondTextBox.Text)
 
             'set last save code
             _loadedModuleState = BuildModuleFlags()
@@ -340,7 +320,7 @@ Partial Public Class frmConfig
     End Sub
 
     Private Sub OnCustomServerCheckedChanged(sender As Object, e As EventArgs)
-        If chkACARSCustomServer.Checked = True Then
+        If ZoomToFitCheck.Checked = True Then
             FontSizeBox.Enabled = True
         Else
             FontSizeBox.Enabled = False
@@ -366,32 +346,32 @@ Partial Public Class frmConfig
         activeSystem = LanguageSelector.Text.ToLower
         If activeSystem = "online" Then
             ThemeColorBox.Enabled = True
-            txt_Change_ACFT_HOPPIE_ID.Enabled = True
-            txt_AS_Weather_Dir.Enabled = False
+            LanguageCodeBox.Enabled = True
+            ThemeNameBox.Enabled = False
 
             ThemeLabel.Text = "Program Folder"
 
             MainToolTip.SetToolTip(ThemeLabel, "")
-            MainToolTip.SetToolTip(txt_AS_Weather_Dir, "")
+            MainToolTip.SetToolTip(ThemeNameBox, "")
 
         ElseIf activeSystem = "activesky" Then
             ThemeColorBox.Enabled = False
-            txt_Change_ACFT_HOPPIE_ID.Enabled = False
-            txt_AS_Weather_Dir.Enabled = True
+            LanguageCodeBox.Enabled = False
+            ThemeNameBox.Enabled = True
 
             ThemeLabel.Text = "Active Sky folder"
 
             MainToolTip.SetToolTip(ThemeLabel, "Set the location for the file: current_wx_snapshot.txt")
-            MainToolTip.SetToolTip(txt_AS_Weather_Dir, "Set the location for the file: current_wx_snapshot.txt")
+            MainToolTip.SetToolTip(ThemeNameBox, "Set the location for the file: current_wx_snapshot.txt")
         Else
             ThemeColorBox.Enabled = False
-            txt_Change_ACFT_HOPPIE_ID.Enabled = False
-            txt_AS_Weather_Dir.Enabled = False
+            LanguageCodeBox.Enabled = False
+            ThemeNameBox.Enabled = False
 
             ThemeLabel.Text = "Program Folder"
 
             MainToolTip.SetToolTip(ThemeLabel, "")
-            MainToolTip.SetToolTip(txt_AS_Weather_Dir, "")
+            MainToolTip.SetToolTip(ThemeNameBox, "")
 
         End If
     End Sub

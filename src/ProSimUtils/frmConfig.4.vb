@@ -41,14 +41,14 @@ Partial Public Class frmConfig
         msgcons2 = New ArrayList
         If mySYS.config.hx("General.HOPPIEEnabled") Then msgcons2.Add("HOPPIE")
         If mySYS.config.hx("General.TOPCATEnabled") Then msgcons2.Add("TOPCAT")
-        cboWarningsMessageTarget.DataSource = msgcons2
+        ComboBox01.DataSource = msgcons2
 
         msgcons = New ArrayList
         'Initialize METAR Source combo
         msgcons.Add("WEATHER")
         If mySYS.config.hx("General.VATSIMEnabled") Then msgcons.Add("VATSIM")
         If mySYS.config.hx("General.IVAOEnabled") Then msgcons.Add("IVAO")
-        cmbCat3AlertMessagesTarget.DataSource = msgcons
+        cboConfigACARSSourceATIS.DataSource = msgcons
 
         Dim pll As ArrayList
         pll = New ArrayList
@@ -67,7 +67,7 @@ Partial Public Class frmConfig
     End Sub
 
     Private Sub OnEnabledCheckChanged(sender As Object, e As EventArgs)
-        cmbAto.Enabled = HighlightSelectionCheck.Checked
+        txtConfigIVAPMTL.Enabled = HighlightSelectionCheck.Checked
     End Sub
 
     Private Sub OnDependentCheckChanged(sender As Object, e As EventArgs)
@@ -95,8 +95,8 @@ Partial Public Class frmConfig
             FontDialog44.ShowEffects = False
             FontDialog44.AllowScriptChange = False
             If (FontDialog44.ShowDialog() <> Windows.Forms.DialogResult.Cancel) Then
-                lblACARSFontName.Text = FontDialog44.Font.Name
-                lblACARSFontSize.Text = FontDialog44.Font.Size
+                TextBox46.Text = FontDialog44.Font.Name
+                TextBox35.Text = FontDialog44.Font.Size
                 TextBox47.Text = FontDialog44.Font.Style
             End If
 
@@ -114,8 +114,8 @@ Partial Public Class frmConfig
         Dim enabled As Boolean = CheckBox42.Checked
         ComboBox38.Visible = enabled
         GroupBox37.Enabled = enabled
-        cmbLoadsheetModule.Enabled = enabled
-        txtAutoLoadsheetPort.Enabled = enabled
+        GroupBox33.Enabled = enabled
+        GroupBox48.Enabled = enabled
     End Sub
 
     Private Sub SaveAndReloadConfig()
@@ -128,6 +128,11 @@ Partial Public Class frmConfig
         'reload config back to program variable
         mySYS.config.reloadConfig()
     End Sub
+
+    ''' <summary>The tab control whose pages hold the tagged config controls</summary>
+    Public Function GetMainTabControl() As TabControl
+        Return MainTabControl
+    End Function
 
     Private Sub OnSelectedIndexChanged(sender As Object, e As EventArgs)
         SecondTextBox.Text = ProfileSelector.SelectedIndex

@@ -766,7 +766,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub ConfigurationToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConfigurationToolStripMenuItem.Click
-        frmConfiguration.Show()
+        frmConfig.Show()
     End Sub
 
     Private Sub ImportACARSFilesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InstallACARSFilesToolStripMenuItem.Click
@@ -797,7 +797,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub ViewLogToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewLogToolStripMenuItem.Click
-        logview.Show()
+        frmLog.Show()
     End Sub
 
     Private Sub LogFilesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LogFilesToolStripMenuItem.Click
@@ -819,7 +819,7 @@ Partial Public Class frmMain
 
     Private Sub OpenradToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenToolStripMenuItem.Click
         Try
-            Process.Start("http://127.0.0.1:" & mySYS.config.hx("WWWPort") & "/message?command=list")
+            Process.Start("http://127.0.0.1:" & mySYS.config.hx("General.WWWPort") & "/message?command=list")
         Catch ex As Exception
             mySYS.log.addlog("ERROR OPENING MESSAGE LINK " & vbCrLf & ex.ToString, clsLog.Level.FATAL, thisModule)
         End Try
@@ -896,15 +896,15 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub FDRToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FDRToolStripMenuItem.Click
-        Sensors.Show()
+        frmFDR.Show()
     End Sub
 
     Private Sub EditToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditToolStripMenuItem.Click
-        Helios.Show()
+        frmATISEditor.Show()
     End Sub
 
     Private Sub DebugOnlyToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DebugOnlyToolStripMenuItem.Click
-        TestingForm.Show()
+        frmTools.Show()
     End Sub
 
     Private Sub FToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FToolStripMenuItem.Click
@@ -954,11 +954,11 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub ImportToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ImportToolStripMenuItem.Click
-        ImportACARSProfiles.Show()
+        frmDatabase.Show()
     End Sub
 
     Private Sub OtherToolsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OtherToolsToolStripMenuItem.Click
-        templatesACARS.ShowDialog()
+        frmNavdataMOD.ShowDialog()
     End Sub
 End Class
 End Namespace

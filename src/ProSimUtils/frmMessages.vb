@@ -12,7 +12,7 @@ Public Class frmMessages
     End Sub
 
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles RefreshTimer.Tick
-        ProcessorUplinkBox.Text = mySYS.messages.buffer(clsMessages.bufferQueues.uplink)
+        ProcessorUplinkBox.Text = mySYS.messages.bufferSize(clsMessages.bufferQueues.uplink)
     End Sub
 End Class
 End Namespace

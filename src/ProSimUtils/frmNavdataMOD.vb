@@ -113,7 +113,7 @@ Public Class frmNavdataMOD
     End Sub
     Private Sub _setControls(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Text = "TOOLS"
-        Me.Icon = My.Resources.ProSimUtilsIcon
+        Me.Icon = Acars.ResourceStrings.ProSimUtilsIcon
         Me.ProgressBar1.Value = 0
         Me.RadioButton1.Checked = True
         With Me.Label1

@@ -38,7 +38,7 @@ Public Class frmOverlay
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        drawText(TextBox1.Text, CMDBRIDGE.INREWrapper.x, CMDBRIDGE.INREWrapper.y)
+        drawText(TextBox1.Text, frmOverlayAlign.x, frmOverlayAlign.y)
     End Sub
 
     Private Sub frmOverlay_Load(sender As Object, e As EventArgs) Handles Me.Load

@@ -7,29 +7,29 @@ Public Class frmOverlayAlign
 
         x = 600
         y = 150
-        My.Forms.MFD_Screen_2.Show()
+        frmOverlay.Show()
 
     End Sub
 
     Private Sub btnUp_Click(sender As Object, e As EventArgs) Handles btnUp.Click
         y = y - 5
-        My.Forms.MFD_Screen_2.drawText("XXXXXXXXX", x, y)
+        frmOverlay.drawText("XXXXXXXXX", x, y)
     End Sub
 
     Private Sub btnRight_Click(sender As Object, e As EventArgs) Handles btnRight.Click
         x = x + 5
-        My.Forms.MFD_Screen_2.drawText("XXXXXXXXX", x, y)
+        frmOverlay.drawText("XXXXXXXXX", x, y)
     End Sub
 
     Private Sub btnDown_Click(sender As Object, e As EventArgs) Handles btnDown.Click
 
         y = y + 5
-        My.Forms.MFD_Screen_2.drawText("XXXXXXXXX", x, y)
+        frmOverlay.drawText("XXXXXXXXX", x, y)
     End Sub
 
     Private Sub btnLeft_Click(sender As Object, e As EventArgs) Handles btnLeft.Click
         x = x - 5
-        My.Forms.MFD_Screen_2.drawText("XXXXXXXXX", x, y)
+        frmOverlay.drawText("XXXXXXXXX", x, y)
     End Sub
 
 End Class

@@ -110,7 +110,7 @@ Public Class frmTools
 
 
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button18.Click
-        frmOutput.Show()
+        frmOverlayAlign.Show()
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button19.Click
@@ -190,7 +190,7 @@ Public Class frmTools
     End Sub
 
     Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button22.Click
-        frmOutput.Show()
+        frmACARSEditor.Show()
     End Sub
 
     Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button23.Click
@@ -310,7 +310,7 @@ Public Class frmTools
     End Function
 
     Private Sub Button4_Click_1(sender As Object, e As EventArgs) Handles Button25.Click
-        frmOutput.Show()
+        frmElecDisplay.Show()
     End Sub
 
     Private Sub Button6_Click_1(sender As Object, e As EventArgs) Handles Button26.Click

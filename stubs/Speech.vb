@@ -1,0 +1,25 @@
+' Stand-in for System.Speech.Synthesis (not in Mono): writes what would be spoken to the console.
+Namespace System.Speech.Synthesis
+
+    Public Enum VoiceGender
+        NotSet = 0
+        Male = 1
+        Female = 2
+        Neutral = 3
+    End Enum
+
+    Public Class SpeechSynthesizer
+        Public Property Rate As Integer
+        Public Property Volume As Integer = 100
+        Private gender As VoiceGender = VoiceGender.NotSet
+
+        Public Sub SelectVoiceByHints(ByVal gender As VoiceGender)
+            Me.gender = gender
+        End Sub
+
+        Public Sub SpeakAsync(ByVal textToSpeak As String)
+            Console.WriteLine("[speech {0} rate={1} volume={2}] {3}", gender, Rate, Volume, textToSpeak)
+        End Sub
+    End Class
+
+End Namespace
