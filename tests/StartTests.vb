@@ -18,7 +18,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub TheAppServerAnswersConnectWithTheName()
-        Using client As New TcpClient("127.0.0.1", ProgramFixture.APPPort)
+        Using client As New TcpClient("127.0.0.1", program.APPPort)
             Dim stream = client.GetStream()
             Dim hello = Encoding.UTF8.GetBytes("CONNECT|TESTCLIENT" & vbCr)
             stream.Write(hello, 0, hello.Length)

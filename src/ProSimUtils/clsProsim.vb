@@ -431,11 +431,11 @@ Public Class clsProsim
             Dim _prosimConfigRoot As XmlNode = _xml_doc.DocumentElement
             Dim _acarsNode As XmlNode = _prosimConfigRoot.SelectSingleNode("/config/acars")
 
-            If IsNothing(_acarsNode.Attributes.Item("profile")) = True Then
+            If IsNothing(_acarsNode.Attributes("profile")) = True Then
                 mySYS.log.addlog("Could not read XML: " & _configFile, clsLog.Level.ERROR, Me._INTERFACE)
                 Return False
             End If
-            _ACARSProfile = _acarsNode.Attributes.Item("profile").InnerText
+            _ACARSProfile = _acarsNode.Attributes("profile").InnerText
             'check system is selected
             If _ACARSProfile = "ProSimUtils" Then
                 mySYS.log.addlog("ProSimUtils is selected in config", clsLog.Level.DEBUG, Me._INTERFACE)
