@@ -88,6 +88,7 @@ Namespace FSUIPC
                     Dim o As IOffset = TryCast(w.Target, IOffset)
                     If o IsNot Nothing AndAlso Not o.Flush() Then reads.Add(o)
                 Next
+                If ControlWritten Then RunControl()
                 For Each o As IOffset In reads
                     o.Load()
                 Next
@@ -99,6 +100,17 @@ Namespace FSUIPC
                 If Not Groups.ContainsKey(group) Then Groups.Add(group, New List(Of WeakReference))
                 Groups(group).Add(New WeakReference(o))
             End SyncLock
+        End Sub
+
+        ' A control number written to 0x3110 (its parameter at 0x3114) is carried out by the sim once its group is written;
+        ' the one the sim's state here answers to is the aircraft exit (66390), which moves the airstairs (0x2A48, 0 retracted - 100 extended)
+        Friend Shared ControlWritten As Boolean
+
+        Private Shared Sub RunControl()
+            ControlWritten = False
+            If BitConverter.ToInt32(Peek(&H3110, 4), 0) = 66390 Then
+                Poke(&H2A48, BitConverter.GetBytes(If(BitConverter.ToDouble(Peek(&H2A48, 8), 0) = 0, 100.0, 0.0)))
+            End If
         End Sub
 
         Friend Shared Function Peek(ByVal address As Integer, ByVal length As Integer) As Byte()
@@ -175,6 +187,7 @@ Namespace FSUIPC
             Dim b() As Byte = ToBytes(_value)
             If Not (_set OrElse (TypeOf _value Is BitArray AndAlso Not b.SequenceEqual(_synced))) Then Return _writeOnly
             FSUIPCConnection.Poke(_address, b)
+            If _address = &H3110 Then FSUIPCConnection.ControlWritten = True
             _synced = b
             _set = False
             Return True

@@ -20,7 +20,7 @@ Public Class ProgramFixture
     Private ReadOnly program As Process
 
     Public Sub New()
-        CopyFolder(AppDomain.CurrentDomain.BaseDirectory, Folder)
+        CopyFolder(Path.GetDirectoryName(GetType(ProgramFixture).Assembly.Location), Folder)
         Directory.CreateDirectory(Path.Combine(SimFolder, "ACARS"))
         File.WriteAllText(Path.Combine(SimFolder, "prosim737.exe"), "")
         File.WriteAllText(Path.Combine(SimFolder, "config.xml"), "<config><acars profile=""ProSimUtils"" tailNumber=""CS-TST""/></config>")

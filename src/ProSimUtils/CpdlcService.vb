@@ -142,7 +142,7 @@ Public Class CpdlcService
                         .MIN = Me.MIN.count
                         .MRN = 0
                         .Originator = vars("originator")
-                        .expectedResponse = vars("response")
+                        .Response = [Enum].Parse(GetType(CPDLCMessage.ResponseType), vars("response"))
                         .Content = vars("content")
                     End With
 
@@ -304,9 +304,9 @@ Public Class CpdlcService
                                     Case "HOPPIE"
                                         mySYS.hoppie.processDownlink(Me.CPDLCResponse)
                                     Case "IVAO"
-                                        mySYS.IVAO.IVAP.SendMessage2IVAP(Me.CPDLCResponse.ToString)
+                                        If Not IsNothing(mySYS.IVAO.IVAP) Then mySYS.IVAO.IVAP.SendMessage2IVAP(Me.CPDLCResponse.ToString)
                                     Case "VATSIM"
-                                        mySYS.VATSIM.VATClient.SendMessage2VATClient(Me.CPDLCResponse.ToString)
+                                        If Not IsNothing(mySYS.VATSIM.VATClient) Then mySYS.VATSIM.VATClient.SendMessage2VATClient(Me.CPDLCResponse.ToString)
                                 End Select
 
                                 Me.CPDLCResponse = Nothing
@@ -326,9 +326,9 @@ Public Class CpdlcService
 
                                         mySYS.hoppie.processDownlink(Me.CPDLCResponse)
                                     Case "IVAO"
-                                        mySYS.IVAO.IVAP.SendMessage2IVAP(Me.CPDLCResponse.ToString)
+                                        If Not IsNothing(mySYS.IVAO.IVAP) Then mySYS.IVAO.IVAP.SendMessage2IVAP(Me.CPDLCResponse.ToString)
                                     Case "VATSIM"
-                                        mySYS.VATSIM.VATClient.SendMessage2VATClient(Me.CPDLCResponse.ToString)
+                                        If Not IsNothing(mySYS.VATSIM.VATClient) Then mySYS.VATSIM.VATClient.SendMessage2VATClient(Me.CPDLCResponse.ToString)
                                 End Select
                             End If
                             Me.CPDLCResponse = Nothing
@@ -626,6 +626,7 @@ Public Class CpdlcService
                         Else
                             mySYS.log.addlog("Invalid! NOT LOGGED", clsLog.Level.DEBUG, "CPDLC.ATC")
                             mySYS.CPDLC.Info.status = STATUS.WARN
+                            ExpectedResponse = ""
                         End If
                     End If
 

@@ -79,11 +79,11 @@ Public Class FlightManagementSystem
             If mySYS.prosim.Info.status <> STATUS.FAIL Then
                 With mySYS.ACARS.currentFlight
                     If .isLoaded = False Then
-                        .Origin = leg.origin
-                        .Destination = leg.Destination
-                        .FlightNumber = leg.FlightNumber
+                        .Origin = res.origin
+                        .Destination = res.Destination
+                        .FlightNumber = res.FlightNumber
                         .TailNumber = mySYS.Aircraft.Registration
-                        .Route = leg.Route
+                        .Route = res.Route
                         .isLoaded = True
                     End If
                 End With

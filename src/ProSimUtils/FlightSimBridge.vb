@@ -68,6 +68,7 @@ Partial Public Class FlightSimBridge
 
         MyBase.New()
 
+        Info.status = 2
         load(_classString, 1)
         start()
         ' Add airstairs offset
@@ -86,7 +87,6 @@ Partial Public Class FlightSimBridge
 
         createMonitorOffsets()
 
-        Info.status = 2
     End Sub
     Private Sub createMonitorOffsets()
 
@@ -147,7 +147,7 @@ Partial Public Class FlightSimBridge
                 End If
 
             Next
-            lastDoors = Systems.doors
+            lastDoors = New BitArray(Systems.doors)
             Return False
         Catch ex As Exception
             log.addlog(ex.ToString, clsLog.Level.FATAL, _classString)
@@ -612,8 +612,8 @@ Partial Public Class FlightSimBridge
 
 
         Catch ex As Exception
-            handleException(ex, _classString, "w_offset: Unable to read offset ->")
-            Return "UNABLE TO WRITE OFFSET " & offset & " ERROR " & ex.Message
+            handleException(ex, _classString, "r_offset: Unable to read offset ->")
+            Return "UNABLE TO READ OFFSET " & offset & " ERROR " & ex.Message
         End Try
 
 

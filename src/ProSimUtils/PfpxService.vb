@@ -81,6 +81,7 @@ Public Class PfpxService
         Try
             If Not mySYS.config.hx("General.PFPXEnabled") = True Then
                 answer.ResponseString = "PFPX MODULE DISABLED"
+                Return answer
             End If
             Dim command As String = ""
 
@@ -365,7 +366,7 @@ Public Class PfpxService
             End If
 
             For Each f In schedules2
-                If f.Value.FlightNumber.Contains(flightID) Then
+                If flightID.Contains(f.Value.FlightNumber) Then
                     mySYS.log.addlog(String.Format("Flight {0} found!", flightID), clsLog.Level.VERB, moduleName)
                     Return LoadFlightByIDX(f.Key)
                 End If
@@ -1217,11 +1218,13 @@ Public Class PfpxService
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     Private Sub scheduleFileChanged(sender As Object, e As FileSystemEventArgs) Handles fsw.Changed
-        fsw.EnableRaisingEvents = False
-        mySYS.log.addlog("Schedules.txt file change detected. Reloading schedules...", clsLog.Level.DEBUG, moduleName)
-        Threading.Thread.Sleep(1000)
-        Me.LoadSchedulesFromTXT()
-        fsw.EnableRaisingEvents = True
+        SyncLock fsw
+            fsw.EnableRaisingEvents = False
+            mySYS.log.addlog("Schedules.txt file change detected. Reloading schedules...", clsLog.Level.DEBUG, moduleName)
+            Threading.Thread.Sleep(1000)
+            Me.LoadSchedulesFromTXT()
+            fsw.EnableRaisingEvents = True
+        End SyncLock
     End Sub
 
 #End Region

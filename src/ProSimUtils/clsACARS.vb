@@ -875,6 +875,7 @@ Partial Public Class clsACARS
         ''' <remarks></remarks>
         Public Sub New()
             _wrapColumns = CStr(mySYS.config.hx("ACARS.PrinterColumns"))
+            If mySYS.config.hx("Advanced.EnableVirtualPrinter") Then virtualPrinter = New _virtualPrinter
             If mySYS.config.hx("ACARS.PrinterEnabled") Then
 
 
@@ -882,8 +883,6 @@ Partial Public Class clsACARS
 
                 pageheader = "ACARS BEGIN  " & vbFormFeed
                 pagetrailer = vbLf & vbLf & "ACARS END" & vbFormFeed
-
-                If mySYS.config.hx("Advanced.EnableVirtualPrinter") Then virtualPrinter = New _virtualPrinter
 
             Else
                 Finalize()
@@ -1582,6 +1581,7 @@ Partial Public Class clsACARS
                     content = HttpUtility.ParseQueryString(messageUri.Query).Get("content")
                     mySYS.messages.send2Buffer(clsMessages.bufferQueues.DOWNLINK, New clsMessages.DataLinkMessage With {
                                                    .queue = clsMessages.DataLinkQueues.AOC,
+                                                   .direction = clsMessages.DataLinkMessage.messageDirection.DOWNLINK,
                                                    .source = clsMessages.DataLinkMessage.messageNetwork.DATALINK,
                                                    .address = "OPS",
                                                    .type = clsMessages.DataLinkMessage.messageType.OOOI,
@@ -1671,6 +1671,8 @@ Partial Public Class clsACARS
                 onlineNetwork = IVAO Or VATSIM
 
                 TOPCAT = CBool(mySYS.config.hx("General.TOPCATEnabled"))
+
+                SATCOM = CBool(mySYS.config.hx("ACARS.SATCOMEnabled"))
 
                 Identification = CStr(mySYS.config.hx("HOPPIE.Identification"))
 
@@ -1980,7 +1982,7 @@ Partial Public Class clsACARS
                                     End If
                                     route = mySYS.PFPX.getRoute(CompanyFlightNumber, True)
                                 Case "VA" 'VIRTUAL AIRLINE
-                                    Dim proceedFMS As Boolean = False
+                                    Dim proceedFMS As Boolean = alreadyInCache
                                     If Not alreadyInCache Then
                                         proceedFMS = mySYS.VA.getFlight(currentFlight, New ArrayList From {CompanyFlightNumber, CompanyDeparture, CompanyDestination})
                                     End If
@@ -1991,8 +1993,10 @@ Partial Public Class clsACARS
                                         GoTo returnResult
                                     End If
                                 Case "IVAO" 'ONLINE DISPATCH IVAO
+                                    If Not alreadyInCache Then mySYS.IVAO.getService(currentFlight)
                                     route = mySYS.IVAO.getRoute(CompanyFlightNumber, False)
                                 Case "VATSIM" 'ONLINE DISPATCH VATSIM
+                                    If Not alreadyInCache Then mySYS.VATSIM.getFlight(currentFlight, New ArrayList From {CompanyFlightNumber, CompanyDeparture, CompanyDestination})
                                     route = mySYS.VATSIM.getRoute(CompanyFlightNumber, False)
                                 Case Else
                                     httpResult = ""

@@ -8,6 +8,7 @@ Public Class clsADSC
     Private fp As String = "ADS-C"
 
     Private _lastMessage As String = ""
+    Private _station As String = Nothing
 
     Public WithEvents Timer1 As New System.Windows.Forms.Timer
     Private WithEvents serviceTimer As System.Timers.Timer
@@ -252,6 +253,7 @@ Public Class clsADSC
             _lastMessage = m
 
             If m.Contains("REQUEST PERIODIC") Then
+                _station = m.Split(" ")(0)
                 enableADSC()
             End If
 
@@ -324,7 +326,7 @@ Public Class clsADSC
                 log.addlog("ADSC message created: " & m, clsLog.Level.DEBUG, fp)
 
 
-                If hoppie.hSendMessage("ads-c", m, Nothing) = False Then
+                If hoppie.hSendMessage("ads-c", m, _station) = False Then
                     log.addlog("Error sending message back to Hoppie module", clsLog.Level.ERROR, fp)
                     Exit Sub
                 End If

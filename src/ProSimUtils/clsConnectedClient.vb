@@ -22,6 +22,10 @@ Public Class clsConnectedClient
         Me.mClient = client
         mThread = New Thread(New ThreadStart(AddressOf ReadFromConnectedClient))
         mThread.IsBackground = True
+    End Sub
+
+    'reads once the server handles what it reads
+    Public Sub start()
         mThread.Start()
     End Sub
 
@@ -92,6 +96,8 @@ Public Class clsConnectedClient
 
         Catch ex As Exception
         End Try
+        'the socket closed: the server drops the client as on DISCONNECT (unless it already did)
+        If mClient IsNot Nothing Then RaiseEvent dataReceived(Me, "DISCONNECT")
 
     End Sub
 
@@ -104,7 +110,7 @@ Public Class clsConnectedClient
                 writer.Flush()
             End SyncLock
         Catch f As Exception
-            MessageBox.Show(f.ToString())
+            mySYS.log.addlog(f.ToString(), clsLog.Level.ERROR, "SERVER")
         End Try
 
     End Sub

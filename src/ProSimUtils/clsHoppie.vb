@@ -55,7 +55,7 @@ Public Class clsHoppie
         End Sub
 
         Public Overrides Function ToString() As String
-            Return "{" & address & " " & type & " {" & payload & "}"
+            Return "{" & address & " " & type & " {" & payload & "}}"
         End Function
     End Structure
 
@@ -270,6 +270,7 @@ Public Class clsHoppie
             Case "poll"
                 response = ""
                 Try
+                    Me.pollMessages()
                 Catch ex As Exception
                     mdlUtils.handleException(ex, logName, "ProcessHTTPRequest")
                 End Try
@@ -499,7 +500,7 @@ Public Class clsHoppie
             mydestination = mySYS.FMS.leg.Destination
             mypireq = "/data1/" & myorigin & "/" & mydestination & "/" & lat & "/" & lon & "/" & altitude & "/" & heading & "/" & gspeed & "/"
 
-            pireq = fHoppieAddress & "?logon=" & fHoppieLogon & "&from=" & flight & "&to=" & hTo & "&type=position" & "&packet=" & mypireq
+            pireq = fHoppieAddress & "?logon=" & fHoppieLogon & "&from=" & Me.from & "&to=" & hTo & "&type=position" & "&packet=" & mypireq
 
             If mdlUtils.getHTML(pireq, True).StartsWith("ok") Then
                 myFrom = hTo & " position {" & mypireq & "}"
@@ -533,7 +534,7 @@ Public Class clsHoppie
 
         pilotMessage = mySYS.config.hx("HOPPIE.CompanyCode") & " " & type & " {" & message & "}"
 
-        myPacket = hoppieURL & "?logon=" & hoppieLogon & "&from=" & myFrom & "&to=" & myTo & "&type=" & type & "&packet=" & message
+        myPacket = hoppieURL & "?logon=" & hoppieLogon & "&from=" & myFrom & "&to=" & myTo & "&type=" & type & "&packet=" & HttpUtility.UrlEncode(message)
         mySYS.log.addlog("HTTP request: " & myPacket, clsLog.Level.DEBUG, Me.logName)
         response = getHTML(myPacket, True)
 
@@ -612,7 +613,7 @@ Public Class clsHoppie
         Try
             mySYS.log.addlog("Polling HOPPIE for new messages...", clsLog.Level.DEBUG, Me.logName)
 
-            pattern = "{(\w+)\s+(\w+)\s+{([^\{\}]*)}}"
+            pattern = "{([\w-]+)\s+([\w-]+)\s+{([^\{\}]*)}}"
             url = String.Format("{0}?logon={1}&from={2}&to={3}&type=poll",
                     mySYS.config.hx("HOPPIE.Address"),
                     mySYS.config.hx("HOPPIE.Logon"),
@@ -673,6 +674,8 @@ Public Class clsHoppie
                             Me.processCPDLCMessage(message)
                         Case "telex"
                             Me.processTelexMessage(message)
+                        Case Else
+                            Me.processPollResponse("ok " & message.ToString)
                     End Select
                     mySYS.log.addlog("Messages still in the queue: " & Me.messageQueue.Count,
                      clsLog.Level.DEBUG, Me.logName)
@@ -775,7 +778,7 @@ Public Class clsHoppie
         httpRequest = String.Format("{0}?logon={1}&from={2}&to={3}&type={4}&packet={5}",
                                     mySYS.config.hx("HOPPIE.Address"),
                                     mySYS.config.hx("HOPPIE.Logon"),
-                                    msg.CALLSIGN, msg.Originator, "cpdlc",
+                                    Me.from, msg.Originator, "cpdlc",
                                     System.Web.HttpUtility.UrlEncode(payload))
 
         mdlUtils.getHTML(httpRequest, True)

@@ -36,7 +36,7 @@ Public Class clsIVAO
         If CBool(config.hx("IVAO.IVAPEnabled")) Then IVAP = New clsIVAP
         If enabled Then
             Info.status = STATUS.FAIL
-            Me.load(_name, 180)
+            Me.load(_name, 60)
             Me.start()
         End If
     End Sub

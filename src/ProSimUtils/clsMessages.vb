@@ -172,6 +172,7 @@ Public Class clsMessages
                             Case Else
                                 msg.source = DataLinkMessage.messageNetwork.DATALINK
                         End Select
+                        msg.destination = msg.source 'doDownlink routes by destination
                         Select Case tValidate.Item("type").ToUpper
                             Case "PRIVATE"
                                 msg.type = DataLinkMessage.messageType.TELEX
@@ -344,11 +345,11 @@ Public Class clsMessages
 
                     Select Case msg.destination
                         Case DataLinkMessage.messageNetwork.IVAO
-                            mySYS.IVAO.IVAP.SendMessage2IVAP(msg.textContent)
+                            If Not IsNothing(mySYS.IVAO.IVAP) Then mySYS.IVAO.IVAP.SendMessage2IVAP(msg.textContent)
                         Case DataLinkMessage.messageNetwork.VATSIM
                             If Not CBool(mySYS.config.Items("VATSIM.vPilotPlugin")) Then
 
-                                If CBool(mySYS.config.Items("General.VATSIMEnabled")) Then _
+                                If Not IsNothing(mySYS.VATSIM.VATClient) Then _
                                         mySYS.VATSIM.VATClient.SendMessage2VATClient(msg.textContent)
                             End If
 

@@ -42,6 +42,7 @@ Public Class clsPSUServer
             Dim newClientConnected As New clsConnectedClient(client)
             AddHandler newClientConnected.dataReceived, AddressOf ReceivedData
             mConnectedClients.Add(newClientConnected)
+            newClientConnected.start()
         End While
     End Sub
     Public Sub removeClient(client As clsConnectedClient)
@@ -76,6 +77,8 @@ Public Class clsPSUServer
                     ' send back the name to the client
                     sender.SendMessage(sender.clientName)
                     RaiseEvent clientConnected(sender.clientName)
+                Else
+                    sender.SendMessage("NAK")
                 End If
 
             Case "DISCONNECT"

@@ -270,7 +270,7 @@ Public Class clsProsim
             If Me.hasVar(DataRef) Then
                 If Me.data(DataRef).CanWrite Then
                     Dim ACARSRefToWriteTo As DataRef = New DataRef(DataRef, Me.link)
-                    ACARSRefToWriteTo.value = If(value.ToLower = "true", True, False)
+                    ACARSRefToWriteTo.value = If(Me.data(DataRef).DataType = "Boolean", value.ToLower = "true", value)
                     Return XmlResponder.success(request, ACARSRefToWriteTo.value)
                 Else
                     Return XmlResponder.fromError(191, request, "", "DataRef (" & DataRef & ") is read only!")
@@ -342,8 +342,8 @@ Public Class clsProsim
             Me.Major = CInt(_in.Split(".")(0))
             Dim _minor = _in.Split(".")(1)
             If _minor.Contains("b") Then
-                Me.Build = _minor.Split("b")(1)
-                Me.Minor = _minor.Split("b")(0)
+                Me.Build = CInt(_minor.Split("b")(1))
+                Me.Minor = CInt(_minor.Split("b")(0))
             Else
                 Me.Minor = CInt(_minor)
                 Me.Build = 0

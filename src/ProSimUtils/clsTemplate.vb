@@ -308,11 +308,11 @@ ErrHandler:
                     Case "round"
                         'round function
                         varString = doArithmetics(funcMatch.Groups(2).Value, opperator.Success)
-                        varString = Math.Round(Convert.ToDouble(varString.Replace(".", ",")), 0)
+                        varString = Math.Round(Convert.ToDouble(varString.Replace(".", decimalSeparator)), 0)
                     Case "lb"
                         'kilograms to pounds function
                         varString = doArithmetics(funcMatch.Groups(2).Value, opperator.Success)
-                        varString = Acars.UnitConverter.KgToLb(Convert.ToDouble(varString.Replace(".", ",")))
+                        varString = Acars.UnitConverter.KgToLb(Convert.ToDouble(varString.Replace(".", decimalSeparator)))
                     Case "concat"
                         'concat function
                         'only additions for now
@@ -375,16 +375,16 @@ ErrHandler:
                     Select Case opMatch.Value
 
                         Case "+"
-                            result = Convert.ToDouble(varArguments(0).Replace(".", ",")) + Convert.ToDouble(varArguments(1).Replace(".", ","))
+                            result = Convert.ToDouble(varArguments(0).Replace(".", decimalSeparator)) + Convert.ToDouble(varArguments(1).Replace(".", decimalSeparator))
                             resultString = result.ToString
                         Case "-"
-                            result = Convert.ToDouble(varArguments(0).Replace(".", ",")) - Convert.ToDouble(varArguments(1).Replace(".", ","))
+                            result = Convert.ToDouble(varArguments(0).Replace(".", decimalSeparator)) - Convert.ToDouble(varArguments(1).Replace(".", decimalSeparator))
                             resultString = result.ToString
                         Case "/"
-                            result = Convert.ToDouble(varArguments(0).Replace(".", ",")) / Convert.ToDouble(varArguments(1).Replace(".", ","))
+                            result = Convert.ToDouble(varArguments(0).Replace(".", decimalSeparator)) / Convert.ToDouble(varArguments(1).Replace(".", decimalSeparator))
                             resultString = result.ToString
                         Case "*"
-                            result = Convert.ToDouble(varArguments(0).Replace(".", ",")) * Convert.ToDouble(varArguments(1).Replace(".", ","))
+                            result = Convert.ToDouble(varArguments(0).Replace(".", decimalSeparator)) * Convert.ToDouble(varArguments(1).Replace(".", decimalSeparator))
                             resultString = result.ToString
                         Case Else
                             mySYS.log.addlog("Invalid arithmetic opperand: " & varstring, clsLog.Level.ERROR, ModuleName)

@@ -117,7 +117,7 @@ Public Class clsVATSIM
             If IO.File.Exists(temp & "\vatsim.whazzup_") Then
                 IO.File.Copy(temp & "\vatsim.whazzup_", temp & "\vatsim.whazzup.txt", True)
                 Info.status = STATUS.OK
-                If Not Info.message.Contains("WHAZZUP OK") Then Info.message = Info.message & vbCrLf & "WHAZZUP OK"
+                If Info.message Is Nothing OrElse Not Info.message.Contains("WHAZZUP OK") Then Info.message = Info.message & vbCrLf & "WHAZZUP OK"
             End If
         Catch ex As Exception
             log.addlog(ex.ToString, clsLog.Level.FATAL, _name)
@@ -272,7 +272,7 @@ Public Class clsVATSIM
                 currentFlight.Route = vatsimData.route
                 Return True
             Else
-                log.addlog("No flight found for VID " & config.valueOf("IVAO.VID"), clsLog.Level.WARN, _name)
+                log.addlog("No flight found for CID " & config.valueOf("VATSIM.CID"), clsLog.Level.WARN, _name)
                 Return False
             End If
         Catch ex As Exception
@@ -390,7 +390,7 @@ Public Class clsVATSIM
         <DllImport("USER32.DLL", EntryPoint:="GetWindowText")>
         Private Shared Function GetWindowText(hWnd As IntPtr, lpText As System.Text.StringBuilder, cch As Integer) As Integer
         End Function
-        Private ShellW As IntPtr = GetShellWindow()
+        Private ShellW As IntPtr
         Public Delegate Function EnumWindowProcess(Handle As IntPtr, Parameter As IntPtr) As Boolean
         Friend Delegate Function WindowEnumCallback(hWnd As IntPtr, lParam As Integer) As Boolean
         <DllImport("USER32.DLL", EntryPoint:="GetShellWindow")>
@@ -419,6 +419,7 @@ Public Class clsVATSIM
         Private Function GetAllWindows(processID As Integer) As IDictionary(Of IntPtr, String)
             dic.Clear()
             convertedProcessID = processID
+            ShellW = GetShellWindow()
 
             EnumWindows(Function(Handle As IntPtr, param As Integer) As Boolean
                             If Handle <> ShellW Then
@@ -727,7 +728,7 @@ Public Class clsVATSIM
         End Sub
 
         Public Sub handleDownlink(ByVal sender As Object, ByVal e As clsMessages.downlinkEventArgs)
-            If e.message.source = clsMessages.DataLinkMessage.messageNetwork.VATSIM Then
+            If e.message.destination = clsMessages.DataLinkMessage.messageNetwork.VATSIM Then
                 Dim ts As String = ""
                 If e.message.address = "" Then
                     ts = String.Format("radiomsg|{0}", e.message.textContent)

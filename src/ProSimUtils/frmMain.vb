@@ -529,7 +529,7 @@ Partial Public Class frmMain
             End If
 
             'VATSIM CLIENT STATUS
-            If mySYS.config.hx("VATSIM.ClientEnabled") Then
+            If Not IsNothing(mySYS.VATSIM.VATClient) Then
                 With mySYS.VATSIM.VATClient
                     If lblStatusVATClient.Text <> .Info.lblStatus Then
                         lblStatusVATClient.Text = .Info.lblStatus
@@ -747,7 +747,7 @@ Partial Public Class frmMain
                 mySYS.IVAO.IVAP.GetIVAPNewMessages()
             End If
 
-            If mySYS.config.hx("VATSIM.ClientEnabled") Then
+            If Not IsNothing(mySYS.VATSIM.VATClient) Then
                 mySYS.VATSIM.VATClient.GetVATHandles()
             End If
 
