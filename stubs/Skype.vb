@@ -45,17 +45,12 @@ Namespace SKYPE4COMLib
     End Class
 
     Public Class [Call]
-        Private Shared lastId As Integer = 0
         Friend Owner As Skype
-        Public ReadOnly Property Id As Integer
+        Public Property Id As Integer
         Public Property Type As TCallType = TCallType.cltOutgoingP2P
         Public Property Status As TCallStatus = TCallStatus.clsUnplaced
         Public Property PartnerHandle As String = ""
         Public Property PartnerDisplayName As String = ""
-
-        Public Sub New()
-            Id = Interlocked.Increment(lastId)
-        End Sub
 
         Public Sub Finish()
             Owner?.SetStatus(Me, TCallStatus.clsFinished)
@@ -67,6 +62,7 @@ Namespace SKYPE4COMLib
     End Class
 
     Public Class Skype
+        Private Shared lastId As Integer = 0
         Private ReadOnly calls As New Dictionary(Of Integer, [Call])
 
         Public Event CallStatus(ByVal pCall As [Call], ByVal Status As TCallStatus)
@@ -88,7 +84,7 @@ Namespace SKYPE4COMLib
         End Property
 
         Public Function PlaceCall(ByVal Target As String, Optional ByVal Target2 As String = "", Optional ByVal Target3 As String = "", Optional ByVal Target4 As String = "") As [Call]
-            Dim c As New [Call] With {.Owner = Me, .Type = TCallType.cltOutgoingP2P, .PartnerHandle = Target, .PartnerDisplayName = Target}
+            Dim c As New [Call] With {.Id = Interlocked.Increment(lastId), .Owner = Me, .Type = TCallType.cltOutgoingP2P, .PartnerHandle = Target, .PartnerDisplayName = Target}
             SyncLock calls
                 calls(c.Id) = c
             End SyncLock

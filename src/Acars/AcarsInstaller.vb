@@ -132,7 +132,7 @@ Module AcarsInstaller
             'all clear
             mySYS.log.addlog("Copying new files to: " + destFolder, clsLog.Level.INFO, _installTag)
             For Each sourceFile In System.IO.Directory.GetFiles(sourceFolder)
-                System.IO.File.Copy(sourceFile, destFolder + "\" + sourceFile.Split("\").Last, True)
+                System.IO.File.Copy(sourceFile, destFolder + "\" + IO.Path.GetFileName(sourceFile), True)
                 mySYS.log.addlog("Copying file: " + sourceFile, clsLog.Level.DEBUG, _installTag)
             Next
             mySYS.log.addlog("Files copied!", clsLog.Level.INFO, _installTag)

@@ -79,6 +79,7 @@ Module AcarsUtils
 
     Public Function PlayChime(ByVal str As String) As String
         Try
+            PlayFile(ChimeFilePath)
             Return str
 
         Catch ex As Exception

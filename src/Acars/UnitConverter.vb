@@ -57,7 +57,7 @@ Module UnitConverter
     Public Function ParseThousandths(value As String) As Integer
         Try
             If value.Contains(".") Then
-                Return CInt(CDbl(value.Split(".")(0)) * 1000 + CDbl(value.Split(".")(1)) * 100)
+                Return CInt(CDbl(value.Split(".")(0)) * 1000 + CDbl(value.Split(".")(1).PadRight(3, "0"c).Substring(0, 3)))
             End If
             Return CInt(CDbl(value) * 1000)
         Catch ex As Exception

@@ -142,7 +142,7 @@ Public Class CabinInterface
                     For Each fd As String In IO.Directory.EnumerateDirectories(profilePath)
                         definitionPath = fd + "\ife.xml"
                         If IO.File.Exists(definitionPath) Then
-                            profiles.Add(fd.Split("\"c).Last)
+                            profiles.Add(fd.Split("\"c, "/"c).Last)
                         End If
                     Next
 

@@ -841,7 +841,7 @@ Partial Public Class clsACARS
 
 
             Public Sub print(message As String)
-                Dim tempString As String() = message.Split(Environment.NewLine.ToCharArray)
+                Dim tempString As String() = message.Split((Environment.NewLine & vbFormFeed).ToCharArray)
                 SyncLock _printerString
                     For Each line As String In tempString
                         _printerString.Enqueue(line)

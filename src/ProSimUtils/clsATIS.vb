@@ -190,10 +190,10 @@ Public Class clsATIS
 
     Public Sub startMonitor(station As String)
         currentStation = station
-        If Not isRunning Then start()
         Info.status = mdlUtils.STATUS.OK
         Info.engine = _INFO._engine.MONITOR
-        Me.ServiceTask()
+        '   start runs the first check itself
+        If isRunning Then Me.ServiceTask() Else start()
     End Sub
 
     Public Sub stopMonitor()
@@ -287,16 +287,10 @@ Public Class clsATIS
                 End If
 
             Case ProSimUtilsCore.DATIS.ATISResult.STATION_NOT_FOUND
-                acarsMessage.textContent = "STATION NOT FOUND"
-                acarsMessage.rawContent = acarsMessage.toATISmessage
-                mySYS.messages.send2Buffer(clsMessages.bufferQueues.UPLINK, acarsMessage)
                 '   Stop monitor
                 stopMonitor()
 
             Case Else
-                acarsMessage.textContent = "SERVICE ERROR"
-                acarsMessage.rawContent = acarsMessage.toATISmessage
-                mySYS.messages.send2Buffer(clsMessages.bufferQueues.UPLINK, acarsMessage)
                 '   Stop monitor
                 stopMonitor()
 

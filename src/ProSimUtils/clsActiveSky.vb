@@ -101,7 +101,7 @@ Public Class clsActiveSky
                     tafArray = Regex.Split(metarICAO, "::")
                     If tafArray(0) = ICAO Then
                         If tafArray(2) = "*" Then
-                            response = "TAF UNAVAILABLE UNAVAILABLE FOR " & ICAO
+                            response = "TAF UNAVAILABLE FOR " & ICAO
                         Else
                             response = tafArray(2)
                         End If

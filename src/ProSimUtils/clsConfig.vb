@@ -990,8 +990,8 @@ Public Class clsConfig
             .AppendLine(clsHTMLHelper.linkCSS("/css/prosimutils.css"))
             .AppendLine(clsHTMLHelper.linkCSS("/css/config.css"))
             .AppendLine(clsHTMLHelper.linkCSS("/css/jquery-ui.css"))
-            .AppendLine(clsHTMLHelper.linkJS("/js/jquery-ui.js"))
             .AppendLine(clsHTMLHelper.linkJS("/js/jquery-1.10.2.js"))
+            .AppendLine(clsHTMLHelper.linkJS("/js/jquery-ui.js"))
             .AppendLine(clsHTMLHelper.linkJS("/js/config.js"))
 
             .AppendLine("</head>")

@@ -180,7 +180,7 @@ Public Class clsDatabase
 
             '   select <fields> from <table> where <clause>
             '  group(1) = select <fields>[group(2)] from <table>[group(3)] where <clause>[group(4)]
-            Dim qryExp As String = "(select) ([a-zA-Z,*]*) from ([a-zA-Z]*)( where ([a-zA-Z=%\s\']*))?"
+            Dim qryExp As String = "(select) ([a-zA-Z,*]*) from ([a-zA-Z]*)( where ([a-zA-Z0-9=%\s\']*))?"
 
             Dim qryStatus As Boolean
 

@@ -377,7 +377,7 @@ Public Class clsGateMonitor
                         elementPath = item & "\gatemonitor.xml"
 
                         If File.Exists(elementPath) Then
-                            list.Add(item.Split("\"c).Last)
+                            list.Add(item.Split("\"c, "/"c).Last)
                         End If
                     Next
 
@@ -575,7 +575,7 @@ Public Class clsGateMonitor
     End Function
 
     Private Shared Function isInsideFolder(ByVal baseFolder As String, ByVal subPath As String) As Boolean
-        Dim basePath As String = Path.GetFullPath(baseFolder).TrimEnd("\"c, "/"c) & "\"
+        Dim basePath As String = Path.GetFullPath(baseFolder).TrimEnd("\"c, "/"c) & Path.DirectorySeparatorChar
         Dim fullPath As String = Path.GetFullPath(Path.Combine(basePath, subPath))
 
         Return fullPath.StartsWith(basePath, StringComparison.OrdinalIgnoreCase)

@@ -312,7 +312,7 @@ Public Class clsLandPerformance
                     AC = " LDW=" & If(clsLandPerformance._THISISKG, _LInfo.LW, Acars.AcarsUtils.PoundsToKilograms(_LInfo.LW)) & " MAXLDW=" & myAircraft.weights.MLW.Kilograms
 
 
-                    cghoption = " FLAPS=" & flaps & " AIRCOND=" & aircond & " ANTIICE=" & antiice & " CONTAMIN=" & rwyCond & " LDGMODE=" & landingmode
+                    cghoption = " FLAPS=" & flaps & " AIRCOND=" & aircond & " ANTIICE=" & antiice & " CONTAMIN=" & rwyCond & " LDGMODE=" & landingmode & " BRKMODE=" & BrakeMode
 
                     Fline = " REGISTRATION=" & myAircraft.registration & " WU=" & WU & " DU=M"
 

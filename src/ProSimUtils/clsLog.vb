@@ -169,7 +169,11 @@ Public Class clsLog
     Public Function getErrors()
         Try
             Dim res As String = ""
-
+            SyncLock logCollection
+                For Each dr As DataRow In logCollection.Select("Level IN ('ERROR', 'FATAL')", "ID")
+                    res = res & String.Join(" | ", dr.ItemArray.ToArray) & vbNewLine
+                Next
+            End SyncLock
             Return res
         Catch ex As Exception
             addlog(ex.ToString, Level.FATAL, _module)
@@ -209,13 +213,15 @@ Public Class clsLog
 
     End Sub
     'Delete everything in the log collection
-    Public Sub Purge()
-        Dim res As Boolean = False
+    Public Sub Purge(Optional logFiles As Boolean = True, Optional debugFiles As Boolean = False)
+        Dim res As Boolean = True
         Dim msg As String = ""
+        Dim errorFolder As String = Application.StartupPath & "\error\"
         'Build warning message
-        msg = msg & "This will delete all log files."
+        msg = msg & "This will delete all " & If(logFiles And debugFiles, "log and debug", If(debugFiles, "debug", "log")) & " files."
         If MsgBox(msg & vbNewLine & "Are you sure you want to continue?", vbExclamation + vbOKCancel) = vbOK Then
-            res = purgeFiles
+            If logFiles Then res = purgeFiles
+            If debugFiles AndAlso IO.Directory.Exists(errorFolder) Then res = purgeFiles(errorFolder) And res
             If res Then
                 addlog("Log Files purged", Level.INFO, _module)
                 MsgBox("Files purged", vbInformation + vbOKOnly)

@@ -102,7 +102,7 @@ Public Class clsSeatmap
             Dim m As Match = Regex.Match(seat, rex)
             If m.Success = True Then
                 Dim r As String = m.Groups(1).Value
-                Dim s As String = m.Groups(2).Value
+                Dim s As String = m.Groups(2).Value.ToUpper
 
                 If Me.rows.ContainsKey(r) = True Then
                     With Me.rows(r)
@@ -151,7 +151,7 @@ Public Class clsSeatmap
             Dim m As Match = Regex.Match(seat, rex)
             If m.Success = True Then
                 Dim r As String = m.Groups(1).Value
-                Dim s As String = m.Groups(2).Value
+                Dim s As String = m.Groups(2).Value.ToUpper
 
                 If Me.rows.ContainsKey(r) = True Then
                     If Me.rows(r).seats.ContainsKey(s) = True Then

@@ -661,7 +661,7 @@ Public Class clsTOPCAT
                     Case "INTERSECTIONLIST"
                         Dim runway As String = HttpUtility.ParseQueryString(request.Query).Get("RUNWAY")
                         Dim intersections As String = getIntersections(runway)
-                        If intersections <> "ERRO" Then Return intersections
+                        If intersections <> "ERROR" Then Return intersections
                         Return "ERROR"
 
 
@@ -901,7 +901,7 @@ Public Class clsTOPCAT
         Dim lines() As String
 
         Try
-            outstr = "AIRCRAFTLIST"
+            outstr = "/AIRCRAFTLIST"
             returnstr = connect(outstr)
             If returnstr.StartsWith("OK") Then
                 lines = returnstr.Split(vbNewLine)
@@ -980,14 +980,14 @@ Public Class clsTOPCAT
             topcat.WindowStyle = ProcessWindowStyle.Hidden
             topcat.UseShellExecute = False
             Dim process As Process = System.Diagnostics.Process.Start(topcat)
-            Dim output As IO.StreamReader = process.StandardOutput
+            Dim output As Task(Of String) = process.StandardOutput.ReadToEndAsync
             process.WaitForExit(30000)
             If delay And _applyDelay Then
                 'if VHF sel is off then no communication can be established...
                 Threading.Thread.Sleep(mdlUtils.VHFDelay() * 1000)
             End If
             If process.HasExited Then
-                Dim outstr As String = output.ReadToEnd
+                Dim outstr As String = output.Result
                 If outstr.StartsWith("OK") Then
                     mySYS.log.addlog("OK - OUTPUT VALID", clsLog.Level.DEBUG, _classname)
                     mySYS.log.addlog("OUTPUT: " & outstr, clsLog.Level.DEBUG, _classname)

@@ -34,14 +34,14 @@ Public Class clsWeatherService
             Dim metarAddress As String = ""
             Dim html As String
             For Each statn As String In stations
-                If Regex.IsMatch(statn.ToUpper, "[A-Z][A-Z][A-Z][A-Z]") Then
+                If statn <> "" AndAlso Regex.IsMatch(statn.ToUpper, "[A-Z][A-Z][A-Z][A-Z]") Then
                     Select Case weatherSource
                         Case "ivao"
                             html = mdlUtils.getHTML(mySYS.IVAO.Info.metarPath & "?id=" & statn, True)
-                            res += html
+                            res += html & vbLf
                         Case "vatsim"
                             html = mdlUtils.getHTML(mySYS.VATSIM.Info.metarPath & "?id=" & statn, True)
-                            res += html
+                            res += html & vbLf
                         Case "activesky"
                             res += activeSky.getMetar(statn)
                         Case Else
@@ -64,11 +64,11 @@ Public Class clsWeatherService
             Dim tafAddress As String = ""
             Dim html As String
             For Each statn As String In stations
-                If Regex.IsMatch(statn.ToUpper, "[A-Z][A-Z][A-Z][A-Z]") Then
+                If statn <> "" AndAlso Regex.IsMatch(statn.ToUpper, "[A-Z][A-Z][A-Z][A-Z]") Then
                     Select Case weatherSource
                         Case "ivao"
                             html = mdlUtils.getHTML(mySYS.IVAO.Info.tafPath & "?id=" & statn, True)
-                            res += html
+                            res += html & vbLf
                         Case "vatsim"
                             tafAddress = mySYS.config.hx("ACARS.SourceTAF").Replace("{STATION}", statn)
                             html = mdlUtils.getHTML(tafAddress, True)
@@ -156,6 +156,7 @@ Public Class clsWeatherService
             Return atis
         Catch ex As Exception
             mySYS.log.addlog("Error getting ATIS: " & ex.ToString, clsLog.Level.FATAL, logSource)
+            Return New ProSimUtilsCore.DATIS With {.result = ProSimUtilsCore.DATIS.ATISResult.ERROR, .message = "ERROR"}
         End Try
     End Function
     Private Function writeWind(ByVal b As ProSimUtilsCore.METAR) As String

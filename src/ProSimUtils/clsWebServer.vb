@@ -77,7 +77,7 @@ Public Class clsWebServer
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub stopServer()
-        serverThread.Abort()
+        If Not IsNothing(serverThread) Then serverThread.Abort()
         log.addlog("Stoping HTTP Server...", clsLog.Level.INFO, LOGMODULE)
         Info.status = 2
     End Sub
@@ -101,16 +101,20 @@ Public Class clsWebServer
         Dim _msg As String = ""
         Try
             'try to get host ip address
-            Dim _hostEntry As System.Net.IPHostEntry
-            _hostEntry = System.Net.Dns.GetHostEntry(System.Net.Dns.GetHostName)
-            _INFO.IPs = _hostEntry
-            For Each ip As System.Net.IPAddress In _hostEntry.AddressList
-                If ip.AddressFamily = Sockets.AddressFamily.InterNetwork Then
-                    _msg &= ip.ToString & " "
-                    myIPs.Add(ip.ToString)
-                End If
-            Next
-            log.addlog("... on IP addresses: " & _msg, clsLog.Level.VERB, LOGMODULE)
+            Try
+                Dim _hostEntry As System.Net.IPHostEntry
+                _hostEntry = System.Net.Dns.GetHostEntry(System.Net.Dns.GetHostName)
+                _INFO.IPs = _hostEntry
+                For Each ip As System.Net.IPAddress In _hostEntry.AddressList
+                    If ip.AddressFamily = Sockets.AddressFamily.InterNetwork Then
+                        _msg &= ip.ToString & " "
+                        myIPs.Add(ip.ToString)
+                    End If
+                Next
+                log.addlog("... on IP addresses: " & _msg, clsLog.Level.VERB, LOGMODULE)
+            Catch ex As Exception
+                log.addlog("Could not get the host IP addresses: " & ex.Message, clsLog.Level.WARN, LOGMODULE)
+            End Try
 
             'start the server HttpListener
             AsynchronousListener({"http://+:" & _port & "/"})
@@ -503,6 +507,10 @@ Public Class clsWebServer
             For Each _item As Integer In imessages.items
                 sb.AppendLine("<tr><td colspan=""2"">&nbsp;</td></tr>")
                 sb.AppendLine(String.Format("<tr><th>{0}</th><td>{1}</td></tr>", "ID", _item))
+                If Not mySYS.status.applicationMessages.ContainsKey(_item) Then
+                    sb.AppendLine(String.Format("<tr><th>{0}</th><td>{1}</td></tr>", ("Message"), "Error ID not found."))
+                    Continue For
+                End If
                 sb.AppendLine(String.Format("<tr><th>{0}</th><td>{1}</td></tr>", (("Type")), mySYS.status.applicationMessages(_item).type))
                 sb.AppendLine(String.Format("<tr><th>{0}</th><td>{1}</td></tr>", ("Message"), mySYS.status.applicationMessages(_item).message))
                 sb.AppendLine(String.Format("<tr><th>{0}</th><td>{1}</td></tr>", ("Description"), mySYS.status.applicationMessages(_item).description))

@@ -84,7 +84,7 @@ Partial Public Class frmACARSEditor
 
 
     Private Sub frmACARSEditor_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Me.Name = "ACARS Editor"
+        Me.Text = "ACARS Editor"
 
         loadACARSProfiles()
 

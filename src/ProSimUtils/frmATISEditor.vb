@@ -66,7 +66,7 @@ Public Class frmATISEditor
 
                 For Each TP As TabPage In tabATISEditor.TabPages
 
-                    If TP.Text.ToLower = "terminal" Then TP.Enabled = True
+                    If TP.Text.ToLower = "default" Then TP.Enabled = True
                     If TP.Text.ToLower = "arrival" Then TP.Enabled = False
                     If TP.Text.ToLower = "departure" Then TP.Enabled = False
                     If TP.Text.ToLower = "volmet" Then TP.Enabled = False
@@ -78,7 +78,7 @@ Public Class frmATISEditor
 
                 For Each TP As TabPage In tabATISEditor.TabPages
 
-                    If TP.Text.ToLower = "terminal" Then TP.Enabled = False
+                    If TP.Text.ToLower = "default" Then TP.Enabled = False
                     If TP.Text.ToLower = "arrival" Then TP.Enabled = True
                     If TP.Text.ToLower = "departure" Then TP.Enabled = True
                     If TP.Text.ToLower = "volmet" Then TP.Enabled = False
@@ -89,7 +89,7 @@ Public Class frmATISEditor
             Case "volmet"
                 For Each TP As TabPage In tabATISEditor.TabPages
 
-                    If TP.Text.ToLower = "terminal" Then TP.Enabled = False
+                    If TP.Text.ToLower = "default" Then TP.Enabled = False
                     If TP.Text.ToLower = "arrival" Then TP.Enabled = False
                     If TP.Text.ToLower = "departure" Then TP.Enabled = False
                     If TP.Text.ToLower = "volmet" Then TP.Enabled = True

@@ -5,14 +5,14 @@ Partial Public Class frmConfig
     Inherits System.Windows.Forms.Form
 
     ''' <summary>All done, close up shop.</summary>
-    Private Sub OnCancelClicked(sender As System.Object, e As System.EventArgs)
+    Private Sub OnCancelClicked(sender As System.Object, e As System.EventArgs) Handles FirstButton.Click
         Me.Hide()
     End Sub
 
     ''' <summary>Save the config options to the XML file and re-load</summary>
-    Private Sub OnSaveClicked(sender As System.Object, e As System.EventArgs)
+    Private Sub OnSaveClicked(sender As System.Object, e As System.EventArgs) Handles SecondButton.Click
         Try
-            If FontSizeBox.Text.ToLower.Contains("acarsserver.example") And FontSizeBox.Text.ToLower.Contains("send_message.php") Then
+            If FontSizeBox.Text.ToLower.Contains("acars-relay.example") And FontSizeBox.Text.ToLower.Contains("send_message.php") Then
                 MsgBox("Custom address cannot be the same as the default!", MsgBoxStyle.Information)
                 Exit Sub
             End If
@@ -112,7 +112,7 @@ Partial Public Class frmConfig
             End With
 
             'load logging levels
-            SecondComboBox.DataSource = mySYS.log.levels
+            SecondComboBox.DataSource = mySYS.config.configurationElements("General.LogLevel").valueList
 
             'load IP listener options
             mySYS.WWWServer.myIPs.Add("127.0.0.1")
@@ -242,7 +242,7 @@ Partial Public Class frmConfig
 
     End Sub
 
-    Private Sub OnCpdlcCheckedChanged(sender As Object, e As EventArgs)
+    Private Sub OnCpdlcCheckedChanged(sender As Object, e As EventArgs) Handles FirstCheckBox.CheckedChanged
         If FirstCheckBox.Checked Then
             SixthGroupBox.Enabled = True
         Else
@@ -250,7 +250,7 @@ Partial Public Class frmConfig
         End If
     End Sub
 
-    Private Sub OnDependentCheckedChanged(sender As Object, e As EventArgs)
+    Private Sub OnDependentCheckedChanged(sender As Object, e As EventArgs) Handles EleventhCheckBox.CheckedChanged
         If EleventhCheckBox.Checked = False Then
             TwelfthCheckBox.Checked = False
         End If
@@ -259,7 +259,7 @@ Partial Public Class frmConfig
 
 
     ''' <summary>Open a dialog box for the user to select the location of the TOPCAT file</summary>
-    Private Sub OnBrowseClicked(sender As Object, e As EventArgs)
+    Private Sub OnBrowseClicked(sender As Object, e As EventArgs) Handles ThirdButton.Click
         If FolderBrowser.ShowDialog = Windows.Forms.DialogResult.OK Then FirstTextBox2.Text = FolderBrowser.SelectedPath
     End Sub
 
@@ -319,7 +319,7 @@ Partial Public Class frmConfig
         End Try
     End Sub
 
-    Private Sub OnCustomServerCheckedChanged(sender As Object, e As EventArgs)
+    Private Sub OnCustomServerCheckedChanged(sender As Object, e As EventArgs) Handles ZoomToFitCheck.CheckedChanged
         If ZoomToFitCheck.Checked = True Then
             FontSizeBox.Enabled = True
         Else
@@ -327,17 +327,17 @@ Partial Public Class frmConfig
         End If
     End Sub
 
-    Private Sub OnSyncVisibilityChanged(sender As Object, e As EventArgs)
+    Private Sub OnSyncVisibilityChanged(sender As Object, e As EventArgs) Handles ShowLegendCheck.CheckedChanged
         ZoomLevelSelector.Visible = ShowLegendCheck.Checked
 
         ShowGridCheck.Checked = Not ShowLegendCheck.Checked
     End Sub
 
-    Private Sub OnTopcatBrowseClicked(sender As Object, e As EventArgs)
+    Private Sub OnTopcatBrowseClicked(sender As Object, e As EventArgs) Handles Button61.Click
         If FolderBrowser.ShowDialog = Windows.Forms.DialogResult.OK Then TextBox63.Text = FolderBrowser.SelectedPath
     End Sub
 
-    Private Sub cbo_ACARS_Weather_Client_Source_Click(sender As Object, e As EventArgs)
+    Private Sub cbo_ACARS_Weather_Client_Source_Click(sender As Object, e As EventArgs) Handles LanguageSelector.SelectedIndexChanged
         UpdateSourceOptions()
     End Sub
 

@@ -26,7 +26,6 @@ Partial Public Class frmConfig
         'ACARS MODULE USERS
         acars2 = New ArrayList
         If mySYS.config.hx("General.VAEnabled") Then acars2.Add("VA")
-        If mySYS.config.hx("General.HOPPIEEnabled") Then acars2.Add("HOPPIE")
         If mySYS.config.hx("General.IVAOEnabled") Then acars2.Add("IVAO")
         If mySYS.config.hx("General.VATSIMEnabled") Then acars2.Add("VATSIM")
         If mySYS.config.hx("General.PFPXEnabled") Then acars2.Add("PFPX")
@@ -66,19 +65,19 @@ Partial Public Class frmConfig
         CpdlcSourceCombo.DataSource = acarsll
     End Sub
 
-    Private Sub OnEnabledCheckChanged(sender As Object, e As EventArgs)
+    Private Sub OnEnabledCheckChanged(sender As Object, e As EventArgs) Handles HighlightSelectionCheck.CheckedChanged
         txtConfigIVAPMTL.Enabled = HighlightSelectionCheck.Checked
     End Sub
 
-    Private Sub OnDependentCheckChanged(sender As Object, e As EventArgs)
+    Private Sub OnDependentCheckChanged(sender As Object, e As EventArgs) Handles FourthCheckBox.CheckedChanged
         CpdlcSourceCombo.Enabled = FourthCheckBox.Checked
         CpdlcStyleCombo.Enabled = FourthCheckBox.Checked
     End Sub
 
-    Private Sub btnChangeACARSFont_Click(sender As Object, e As EventArgs)
+    Private Sub btnChangeACARSFont_Click(sender As Object, e As EventArgs) Handles Button45.Click
         Dim style As System.Drawing.FontStyle
         Try
-            Select Case mySYS.config.hx("ACARS.FontSize")
+            Select Case mySYS.config.hx("ACARS.FontStyle")
                 Case 1
                     style = FontStyle.Bold
                 Case 2
@@ -106,7 +105,7 @@ Partial Public Class frmConfig
         End Try
     End Sub
 
-    Private Sub OnSectionCheckChanged(sender As Object, e As EventArgs)
+    Private Sub OnSectionCheckChanged(sender As Object, e As EventArgs) Handles CheckBox42.CheckedChanged
         UpdateSectionState()
     End Sub
 
@@ -134,11 +133,11 @@ Partial Public Class frmConfig
         Return MainTabControl
     End Function
 
-    Private Sub OnSelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub OnSelectedIndexChanged(sender As Object, e As EventArgs) Handles ProfileSelector.SelectedIndexChanged
         SecondTextBox.Text = ProfileSelector.SelectedIndex
     End Sub
 
-    Private Sub OnMirrorCheckChanged(sender As Object, e As EventArgs)
+    Private Sub OnMirrorCheckChanged(sender As Object, e As EventArgs) Handles ShowGridCheck.CheckedChanged
         ShowLegendCheck.Checked = Not ShowGridCheck.Checked
     End Sub
 

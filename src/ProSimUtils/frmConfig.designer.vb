@@ -892,7 +892,7 @@ Partial Class frmConfig
         Me.AutoSaveCheck.Name = "chkConfigACARSEnableVHF3"
         Me.AutoSaveCheck.Size = New System.Drawing.Size(115, 17)
         Me.AutoSaveCheck.TabIndex = 6
-        Me.AutoSaveCheck.Tag = "VHF3Enabled"
+        Me.AutoSaveCheck.Tag = "VHFEnabled"
         Me.AutoSaveCheck.Text = "Enable VHF3 radio"
         Me.AutoSaveCheck.UseVisualStyleBackColor = True
         '

@@ -213,7 +213,7 @@ Public Module mdlUtils
 
                         Dim infoMsg = String.Format("Mandatory key [{0}] found in request [{1}]", key, request.ToString)
 
-                        Dim m As String = HttpUtility.UrlDecode(HttpUtility.ParseQueryString(request.Query).Get(key))
+                        Dim m As String = HttpUtility.ParseQueryString(request.Query).Get(key)
 
                         validList.Add(key, m)
                     End If
@@ -224,7 +224,7 @@ Public Module mdlUtils
                     If IsNothing(k) Then Continue For
 
                     If validList.ContainsKey(k) Then Continue For
-                    Dim m As String = HttpUtility.UrlDecode(HttpUtility.ParseQueryString(request.Query).Get(k))
+                    Dim m As String = HttpUtility.ParseQueryString(request.Query).Get(k)
                     validList.Add(k.ToUpper, If(preserveValueCase, m, m.ToUpper))
 
                 Next
