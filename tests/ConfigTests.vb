@@ -219,13 +219,4 @@ Public Class SettingsTests
         Return False
     End Function
 
-    Private Shared Function Xdo(ParamArray args As String()) As String
-        Dim start As New ProcessStartInfo("xdotool", String.Join(" ", args)) With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Using p = Process.Start(start)
-            Dim out = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return out.Trim()
-        End Using
-    End Function
-
 End Class

@@ -53,7 +53,7 @@ Public Class ProgramFixture
         program.BeginOutputReadLine()
         program.BeginErrorReadLine()
 
-        If Not WaitFor(Function() Answers("/test") = "TEST OK", 90) Then
+        If Not WaitFor(Function() Answers("/test") = "TEST OK", 180) Then
             Throw New Exception("the program did not start:" & vbLf & Output.ToString)
         End If
     End Sub

@@ -162,12 +162,4 @@ Public Class WindowsTests
         Return found
     End Function
 
-    Private Shared Function Xdo(ParamArray args As String()) As String
-        Using p = Process.Start(New ProcessStartInfo("xdotool", String.Join(" ", args)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Dim out = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return out.Trim()
-        End Using
-    End Function
-
 End Class
