@@ -71,6 +71,12 @@ Namespace ProSimSDK
             "aircraft.latitude              | Double  | W |         | Latitude (deg)",
             "aircraft.longitude             | Double  | W |         | Longitude (deg)",
             "aircraft.temperature.oat       | Double  | W |         | Outside air temperature (C)"}
+        ' id | name | description; each failure is armed (true) and cleared (false) through the boolean dataref failure.<name>
+        Private Shared ReadOnly FailureTable As String() = {
+            "1 | engine.1.fire | Engine 1 fire",
+            "2 | engine.2.fire | Engine 2 fire",
+            "3 | hydraulics.A  | Hydraulic system A pressure loss",
+            "4 | dual_bleed    | Bleed 1 + 2 press caution"}
 
         Public Event onConnect()
         Public Event onDisconnect()
@@ -78,6 +84,7 @@ Namespace ProSimSDK
         Private ReadOnly memory As New Dictionary(Of String, Object)
         Private ReadOnly listeners As New Dictionary(Of String, List(Of WeakReference))
         Private ReadOnly failureList As New List(Of Failure)
+        Private ReadOnly armed As New Dictionary(Of String, ArmedFailure)
         Private _connected As Boolean
 
         Public Sub New()
@@ -86,6 +93,13 @@ Namespace ProSimSDK
                 Dim d As New DataRefDescription With {.Name = f(0).Trim, .DataType = f(1).Trim, .CanWrite = f(2).Trim = "W", .Description = f(4).Trim}
                 descriptions.Add(d.Name, d)
                 memory.Add(d.Name, ToType(If(f(3).Trim = "", Nothing, f(3).Trim), d.DataType))
+            Next
+            For Each row As String In FailureTable
+                Dim f = row.Split("|"c)
+                Dim failure As New Failure(CInt(f(0)), f(1).Trim, f(2).Trim)
+                failureList.Add(failure)
+                descriptions.Add("failure." & failure.name, New DataRefDescription With {.Name = "failure." & failure.name, .DataType = "Boolean", .CanWrite = True, .Description = "Failure armed: " & failure.description})
+                memory.Add("failure." & failure.name, False)
             Next
         End Sub
 
@@ -138,9 +152,22 @@ Namespace ProSimSDK
                 If Object.Equals(memory(name), typed) Then Return
                 memory(name) = typed
             End SyncLock
+            If name.StartsWith("failure.") Then ArmOrClear(name.Substring("failure.".Length), CBool(typed))
             For Each ref As DataRef In Listening(name)
                 ref.RaiseChange()
             Next
+        End Sub
+
+        ' arming makes the ArmedFailure (onNew); clearing removes it (onRemove)
+        Private Sub ArmOrClear(ByVal failureName As String, ByVal arm As Boolean)
+            SyncLock armed
+                If arm Then
+                    armed(failureName) = New ArmedFailure(failureList.Find(Function(f) f.name = failureName))
+                ElseIf armed.ContainsKey(failureName) Then
+                    armed(failureName).Remove()
+                    armed.Remove(failureName)
+                End If
+            End SyncLock
         End Sub
 
         Friend Sub Register(ByVal ref As DataRef)

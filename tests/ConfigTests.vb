@@ -79,12 +79,18 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub ToolsConfigurationOpensTheWindowAndCancelHidesItUnsaved()
+    Public Sub ToolsConfigurationOpensTheWindowAndCancelClosesItUnsaved()
         Dim before = File.ReadAllText(program.ConfigFile)
+        Dim warn = ConfigValue("General.WarnWhenClose")
         OpenConfig()
+        Click("Warn when closing")
         Click("Cancel")
         Assert.True(WaitFor(Function() Window("Config") = "", 10))
         Assert.Equal(before, File.ReadAllText(program.ConfigFile))
+        'reopened, the window shows the saved settings, not the cancelled edit
+        OpenConfig()
+        SaveAndRestart(Nothing)
+        Assert.Equal(warn, ConfigValue("General.WarnWhenClose"))
     End Sub
 
     <Fact>

@@ -110,9 +110,10 @@ Public Class VatsimTests
     Public Sub TheServiceTurnsOkAndAnswersAtisAndMetar()
         'the third digit of /server is VATSIM's status: 0 once status.txt is read
         Assert.True(program.WaitFor(Function() program.HttpGet("/server").Substring(2, 1) = "0"))
-        Assert.True(program.WaitFor(Function() program.HttpGet("/vatsim?command=atis&station=LPPT") <> ""))
+        Assert.True(program.WaitFor(Function() program.HttpGet("/vatsim?command=atis&station=LPPT") <> "SERVICE ERROR"))
         Assert.Equal("LISBON INFORMATION A" & vbLf & "RWY 03 IN USE", program.HttpGet("/vatsim?command=atis&station=LPPT"))
-        Assert.Equal("", program.HttpGet("/vatsim?command=atis&station=LPFR"))
+        Assert.Equal("STATION NOT FOUND", program.HttpGet("/vatsim?command=atis&station=LPFR"))
+        Assert.Equal("SERVICE ERROR", program.HttpGet("/vatsim?command=atis"))
         Assert.Equal("LPPT 011200Z 33010KT CAVOK 20/10 Q1015", program.HttpGet("/vatsim?command=weather&type=metar&station=LPPT"))
     End Sub
 
@@ -213,7 +214,7 @@ Public Class UnknownCidTests
 
     <Fact>
     Public Sub AnUnknownCidFillsNoFlight()
-        Assert.True(program.WaitFor(Function() program.HttpGet("/vatsim?command=atis&station=LPPT") <> ""))
+        Assert.True(program.WaitFor(Function() program.HttpGet("/vatsim?command=atis&station=LPPT") <> "SERVICE ERROR"))
         Assert.Equal("", program.HttpGet("/acars?command=aoc.preflight.init.auto"))
         Assert.Contains("No flight found for CID 7654321", program.HttpGet("/log"))
     End Sub
@@ -231,6 +232,8 @@ Public Class IvaoTests
     Public Sub TheIvaoServiceGivesAtisStationsAndTheFiledFlight()
         'the second digit of /server is IVAO's status
         Assert.True(program.WaitFor(Function() program.HttpGet("/server").Substring(1, 1) = "0"))
+        'the first run of the service, a few seconds after the start, already looks for stations (UNICOM at least)
+        Assert.True(program.WaitFor(Function() program.HttpGet("/cpdlc?command=stations").StartsWith("UNICOM"), 30))
         Assert.True(program.WaitFor(Function() program.HttpGet("/ivao?command=atis&station=LPPT") <> "SERVICE ERROR"))
         Assert.Equal("LISBON INFORMATION A" & vbLf & "RWY 03 IN USE", program.HttpGet("/ivao?command=atis&station=LPPT"))
         Assert.Equal("STATION NOT FOUND", program.HttpGet("/ivao?command=atis&station=EDDF"))

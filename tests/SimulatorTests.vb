@@ -62,7 +62,11 @@ Public Class SimulatorTests
         Assert.Contains("<result>LPPO</result>", program.WriteDataRef("aircraft.fms.origin", "LPPO"))
         Assert.Contains("<result>True</result>", program.WriteDataRef("aircraft.engine1.running", "TRUE"))
         Assert.Contains("aircraft.fms.route | FMS route | String", program.HttpGet("/prosim?command=listdatarefs"))
-        Assert.StartsWith("<pre>", program.HttpGet("/prosim?command=activefailures"))
+        'a failure armed through its dataref is listed until it is cleared
+        program.WriteDataRef("failure.engine.1.fire", "true")
+        Assert.Equal("<pre>Engine 1 fire", program.HttpGet("/prosim?command=activefailures").TrimEnd)
+        program.WriteDataRef("failure.engine.1.fire", "false")
+        Assert.Equal("<pre>", program.HttpGet("/prosim?command=activefailures").TrimEnd)
         Assert.Contains("<id>9002</id>", program.HttpGet("/prosim?command=nothing"))
         Assert.Contains("<id>9001</id>", program.HttpGet("/prosim"))
     End Sub

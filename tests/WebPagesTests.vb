@@ -180,6 +180,7 @@ Public Class WebPagesTests
         Assert.Contains("ATC station", program.HttpGet("/ATCStation"))
         Assert.Equal("text/html", program.ContentType("/gatemonitor/control.html"))
         Assert.Equal("text/css", program.ContentType("/css/seatmap.css"))
+        Assert.Equal("image/png", program.ContentType("/images/ProSimUtils1.png")) 'the index page's image
         Assert.Equal("text/xml", program.ContentType("/ife/data.xml"))
         Assert.Equal("application/json", program.ContentType("/test.json")) 'config\contentType.xml
         Dim missing = Assert.Throws(Of WebException)(Sub() program.HttpGet("/nothing.html"))

@@ -50,6 +50,7 @@ Public Class clsIVAO
         Try
             If Info.status <> STATUS.OK Then getStatusFile()
             If Info.status = STATUS.OK Then thread_loadWhazzupFile()
+            Thread.Sleep(5000)
             If fs.Info.status = STATUS.OK AndAlso CStr(config.hx("CPDLC.Source")) = "IVAO" Then getClosestStations()
         Catch ex As Exception
             log.addlog(ex.ToString, clsLog.Level.FATAL, _name)

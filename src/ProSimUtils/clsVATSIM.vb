@@ -218,7 +218,9 @@ Public Class clsVATSIM
                     End Select
                 Case "atis"
                     Dim station As String = HttpUtility.ParseQueryString(request.Query).Get("station")
-                    Return getATIS(station).message
+                    Dim atis As DATIS = getATIS(station)
+                    If atis.result = DATIS.ATISResult.OK Then Return atis.message
+                    Return If(atis.result = DATIS.ATISResult.STATION_NOT_FOUND, "STATION NOT FOUND", "SERVICE ERROR")
                 Case Else
                     Handled = "COMMAND INVALID"
             End Select
@@ -354,6 +356,7 @@ Public Class clsVATSIM
         Catch ex As Exception
             log.addlog("Error getting ATIS: " & ex.ToString, clsLog.Level.FATAL, _name)
             Dim atisData As New DATIS
+            atisData.result = DATIS.ATISResult.ERROR
             Return atisData
         End Try
     End Function

@@ -6,7 +6,7 @@ Partial Public Class frmConfig
 
     ''' <summary>All done, close up shop.</summary>
     Private Sub OnCancelClicked(sender As System.Object, e As System.EventArgs) Handles FirstButton.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 
     ''' <summary>Save the config options to the XML file and re-load</summary>

@@ -24,9 +24,9 @@ Public MustInherit Class ProSimUtilsService
     Public Sub start()
         Try
             mySYS.log.addlog(String.Format("Starting Service...", Acars.UnitConverter._unitsTag), clsLog.Level.INFO, Me._serviceName)
-            Me.QueT()
             serviceTimer.Interval = Me._interval * 1000
             serviceTimer.Start()
+            Me.QueT()
         Catch ex As Exception
             mySYS.log.addlog(String.Format("Unable to start Service: {0}", ex.ToString), clsLog.Level.FATAL, Me._serviceName)
         End Try
