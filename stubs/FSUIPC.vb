@@ -7,27 +7,14 @@ Namespace FSUIPC
 
     ' Values of the sim type word at offset 0x3308
     Public Enum FlightSim
-        NONE = 0
-        FS98 = 1
-        FS2K = 2
-        CFS2 = 3
-        CFS1 = 4
-        FLY = 5
-        FS2K2 = 6
         FS2K4 = 7
         FSX = 8
-        ESP = 9
         Prepar3d = 10
-        FSX64 = 11
-        Prepar3d64 = 12
-        MSFS = 13
     End Enum
 
-    ' Connection states as FlightSimBridge.Info.status holds them
+    ' The connection state as FlightSimBridge.Info.status holds it
     Public Enum FS_STATUS
         READY = 0
-        PAUSED = 1
-        DISCONNECTED = 2
     End Enum
 
     Public Class FSUIPCException

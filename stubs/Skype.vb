@@ -4,27 +4,18 @@ Imports System.Threading
 Namespace SKYPE4COMLib
 
     Public Enum TCallStatus
-        clsUnknown = -1
-        clsUnplaced = 0
-        clsRouting = 1
-        clsEarlyMedia = 2
-        clsFailed = 3
-        clsRinging = 4
-        clsInProgress = 5
-        clsOnHold = 6
-        clsFinished = 7
-        clsMissed = 8
-        clsRefused = 9
-        clsBusy = 10
-        clsCancelled = 11
+        clsRouting
+        clsRinging
+        clsInProgress
+        clsFinished
+        clsCancelled
+        clsFailed
+        clsRefused
     End Enum
 
     Public Enum TCallType
-        cltUnknown = -1
-        cltIncomingPSTN = 0
-        cltOutgoingPSTN = 1
-        cltIncomingP2P = 2
-        cltOutgoingP2P = 3
+        cltOutgoingP2P
+        cltIncomingP2P
     End Enum
 
     Public Class Client
@@ -48,7 +39,7 @@ Namespace SKYPE4COMLib
         Friend Owner As Skype
         Public Property Id As Integer
         Public Property Type As TCallType = TCallType.cltOutgoingP2P
-        Public Property Status As TCallStatus = TCallStatus.clsUnplaced
+        Public Property Status As TCallStatus
         Public Property PartnerHandle As String = ""
         Public Property PartnerDisplayName As String = ""
 

@@ -2,16 +2,13 @@
 Namespace System.Speech.Synthesis
 
     Public Enum VoiceGender
-        NotSet = 0
-        Male = 1
-        Female = 2
-        Neutral = 3
+        Female
     End Enum
 
     Public Class SpeechSynthesizer
         Public Property Rate As Integer
         Public Property Volume As Integer = 100
-        Private gender As VoiceGender = VoiceGender.NotSet
+        Private gender As VoiceGender
 
         Public Sub SelectVoiceByHints(ByVal gender As VoiceGender)
             Me.gender = gender

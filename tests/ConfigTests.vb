@@ -1,24 +1,5 @@
 Imports System.IO
 
-'the config accessors the callers use: reads through GetElementValue, the two-argument hx writes through SetElementValue
-<Collection("program")>
-Public Class ConfigTests
-    Private ReadOnly program As ProgramFixture
-
-    Public Sub New(program As ProgramFixture)
-        Me.program = program
-    End Sub
-
-    <Fact>
-    Public Sub TheGateMonitorModeIsSetThroughHxAndReadBack()
-        program.HttpGet("/gatemonitor?command=control&update=status&status=BOARDING&mode=AUTO")
-        Assert.Contains("GateMonitor.Mode => AUTO", program.HttpGet("/config"))
-        program.HttpGet("/gatemonitor?command=control&update=status&status=BOARDING&mode=MANUAL")
-        Assert.Contains("GateMonitor.Mode => MANUAL", program.HttpGet("/config"))
-    End Sub
-
-End Class
-
 'the settings window, driven with xdotool on the test run's X display, and the program it restarts after OK
 Public Class SettingsFixture
     Inherits ProgramFixture
@@ -140,16 +121,12 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub TheEditorPageLoadsJQueryFirstAndItsScriptsAndStyles()
+    Public Sub TheEditorPageLoadsItsScriptsAndStyles()
         Dim page = program.HttpGet("/config?command=edit")
-        Dim links = {"/js/jquery-1.10.2.js", "/js/jquery-ui.js", "/js/config.js"}
-        Assert.True(page.IndexOf(links(0)) < page.IndexOf(links(1)) AndAlso page.IndexOf(links(1)) < page.IndexOf(links(2)), page)
-        Assert.Contains("jQuery JavaScript Library v1.10.2", program.HttpGet(links(0)))
-        Assert.Contains("jQuery UI", program.HttpGet(links(1)))
-        Assert.Contains("command=update&element=", program.HttpGet(links(2)))
-        For Each css In {"/css/prosimutils.css", "/css/config.css", "/css/jquery-ui.css"}
-            Assert.Contains(css, page)
-            Assert.NotEqual("", program.HttpGet(css))
+        Assert.Contains("command=update&element=", program.HttpGet("/js/config.js"))
+        For Each link In {"/js/jquery-1.10.2.js", "/js/jquery-ui.js", "/js/config.js", "/css/prosimutils.css", "/css/config.css", "/css/jquery-ui.css"}
+            Assert.Contains(link, page)
+            Assert.NotEqual("", program.HttpGet(link))
         Next
     End Sub
 

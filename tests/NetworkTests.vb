@@ -194,7 +194,8 @@ Public Class VatsimTests
             Send(first, "CONNECT|PLUGIN")
             Assert.Equal("PLUGIN", ReadUntil(first, "PLUGIN"))
             Send(second, "CONNECT|PLUGIN")
-            Assert.Equal("NAK", ReadUntil(second, "NAK"))
+            Threading.Thread.Sleep(1000)
+            Assert.Equal(0, second.Available) 'the taken name is not given
 
             first.Close()
             Assert.True(program.WaitFor(Function() Not program.HttpGet("/listremote").Contains(">PLUGIN<")))

@@ -26,7 +26,7 @@ Public Class clsFDR
 
     Private Sub setTimer(ByVal sender As Object, ByVal e As EventArgs)
         Try
-            If mySYS.fs.Info.status = 0 Then
+            If mySYS.fs.Info.status = FSUIPC.FS_STATUS.READY Then
                 Me.saveData(readings.CaptureAirdata)
             End If
         Catch ex As Exception

@@ -213,15 +213,13 @@ Public Class clsLog
 
     End Sub
     'Delete everything in the log collection
-    Public Sub Purge(Optional logFiles As Boolean = True, Optional debugFiles As Boolean = False)
-        Dim res As Boolean = True
+    Public Sub Purge()
+        Dim res As Boolean = False
         Dim msg As String = ""
-        Dim errorFolder As String = Application.StartupPath & "\error\"
         'Build warning message
-        msg = msg & "This will delete all " & If(logFiles And debugFiles, "log and debug", If(debugFiles, "debug", "log")) & " files."
+        msg = msg & "This will delete all log files."
         If MsgBox(msg & vbNewLine & "Are you sure you want to continue?", vbExclamation + vbOKCancel) = vbOK Then
-            If logFiles Then res = purgeFiles
-            If debugFiles AndAlso IO.Directory.Exists(errorFolder) Then res = purgeFiles(errorFolder) And res
+            res = purgeFiles
             If res Then
                 addlog("Log Files purged", Level.INFO, _module)
                 MsgBox("Files purged", vbInformation + vbOKOnly)

@@ -77,8 +77,6 @@ Public Class clsPSUServer
                     ' send back the name to the client
                     sender.SendMessage(sender.clientName)
                     RaiseEvent clientConnected(sender.clientName)
-                Else
-                    sender.SendMessage("NAK")
                 End If
 
             Case "DISCONNECT"

@@ -805,11 +805,11 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub DebugFilesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DebugFilesToolStripMenuItem.Click
-        mySYS.log.Purge(False, True)
+        mySYS.log.Purge()
     End Sub
 
     Private Sub BothToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BothToolStripMenuItem.Click
-        mySYS.log.Purge(True, True)
+        mySYS.log.Purge()
     End Sub
 
     Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click

@@ -1,8 +1,8 @@
 ' Stand-in for the datalink network server (HOPPIE.Address, ...connect.html?logon=&from=&to=&type=&packet=, GET or POST):
-' stations are whoever used it in the last 10 minutes; telex, cpdlc, ads-c, position, posreq and progress packets are kept
+' stations are whoever used it in the last 10 minutes; telex, cpdlc, ads-c, position and posreq packets are kept
 ' for "to" and handed out (then dropped) by its next poll as "ok {FROM type {packet}} ..."; ping answers "ok" ("ok {CALLSIGNS}"
-' for ALL-CALLSIGNS); datareq answers <folder>/datareq/<packet> in hex ("ok {server datareq HEX}"); inforeq "metar|taf|shorttaf|
-' vatatis STATION" answers <folder>/metar|taf|atis/<STATION>.TXT ("ok {server info {TEXT}}"); no logon: "error {...}".
+' for ALL-CALLSIGNS); datareq answers <folder>/datareq/<packet> in hex ("ok {server datareq HEX}"); inforeq "metar|taf
+' STATION" answers <folder>/metar|taf/<STATION>.TXT ("ok {server info {TEXT}}"); no logon: "error {...}".
 Imports System.Collections.Generic
 Imports System.Collections.Specialized
 Imports System.IO
@@ -31,7 +31,7 @@ Namespace StandIns
                         If Not waiting.TryGetValue(from, list) Then Return "ok"
                         waiting.Remove(from)
                         Return "ok " & String.Join(" ", list)
-                    Case "telex", "cpdlc", "ads-c", "position", "posreq", "progress"
+                    Case "telex", "cpdlc", "ads-c", "position", "posreq"
                         If [to] = "" Then Return "error {no to}"
                         If Not waiting.ContainsKey([to]) Then waiting([to]) = New List(Of String)
                         waiting([to]).Add("{" & from & " " & type & " {" & packet & "}}")
@@ -46,9 +46,8 @@ Namespace StandIns
                         Record(String.Format("HOPPIE inforeq from {0}: {1}", from, packet))
                         Dim parts = packet.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
                         Dim kind = If(parts.Length = 2, parts(0).ToLowerInvariant, "")
-                        Dim dir = If(kind = "metar", "metar", If(kind = "taf" OrElse kind = "shorttaf", "taf", If(kind = "vatatis", "atis", Nothing)))
-                        If dir Is Nothing Then Return "error {unknown inforeq " & packet & "}"
-                        Dim f = DataFile(dir & "/" & parts(1) & ".TXT", Nothing)
+                        If kind <> "metar" AndAlso kind <> "taf" Then Return "error {unknown inforeq " & packet & "}"
+                        Dim f = DataFile(kind & "/" & parts(1) & ".TXT", Nothing)
                         If f Is Nothing Then Return "error {no " & kind & " for " & parts(1).ToUpperInvariant & "}"
                         Dim text = String.Join(" ", File.ReadAllLines(f).Select(Function(l) l.Trim).Where(Function(l) l <> "" AndAlso Not Regex.IsMatch(l, "^\d{4}/\d\d/\d\d")))
                         Return "ok {server info {" & text & "}}"
