@@ -168,6 +168,8 @@ Public Class WeatherTests
     Public Sub AStationWithoutAtisIsToldOnceAndTheMonitorStops()
         Try
             program.HttpGet("/config?command=atissource&newsource=IVAO")
+            'once IVAO's whazzup is in
+            Assert.True(program.WaitFor(Function() program.HttpGet("/ivao?command=atis&station=LPXX") = "STATION NOT FOUND"))
             program.HttpGet("/acars?message=5D&airport=LPXX&type=&mode=autoupdatestart")
             Assert.StartsWith("SIM uplink A9:", program.WaitForReceived("STATION NOT FOUND"))
             Threading.Thread.Sleep(3000)
