@@ -39,6 +39,7 @@ Module AcarsInstaller
             'copy files into the right location
             If Not CopyAcarsFiles() Then
                 MsgBox("Error extracting files." & vbCrLf & "Check Log", MsgBoxStyle.Critical, _installTag)
+                Return
             Else
                 isExtracted = True
             End If
