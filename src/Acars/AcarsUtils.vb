@@ -70,7 +70,7 @@ Module AcarsUtils
         Dim fr As Integer = 0
 
         iv = Int(raw / 1000)
-        fr = Int(((raw / 1000) - iv) * 10)
+        fr = (raw - iv * 1000L) \ 100
 
         rt = iv & "." & fr
 
