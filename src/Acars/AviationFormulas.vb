@@ -115,7 +115,10 @@ Module AviationFormulas
             Return ap
         Catch ex As Exception
             MsgBox(ex.ToString)
-            Return Nothing
+            Dim unknown As New AirportLocation
+            unknown.Latitude = Double.NaN
+            unknown.Longitude = Double.NaN
+            Return unknown
         End Try
     End Function
 
