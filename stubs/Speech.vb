@@ -6,6 +6,8 @@ Namespace System.Speech.Synthesis
     End Enum
 
     Public Class SpeechSynthesizer
+        Implements IDisposable
+
         Public Property Rate As Integer
         Public Property Volume As Integer = 100
         Private gender As VoiceGender
@@ -14,8 +16,14 @@ Namespace System.Speech.Synthesis
             Me.gender = gender
         End Sub
 
+        Public Event SpeakCompleted As EventHandler
+
         Public Sub SpeakAsync(ByVal textToSpeak As String)
             Console.WriteLine("[speech {0} rate={1} volume={2}] {3}", gender, Rate, Volume, textToSpeak)
+            RaiseEvent SpeakCompleted(Me, EventArgs.Empty)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
     End Class
 

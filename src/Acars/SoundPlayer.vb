@@ -23,6 +23,7 @@ Module SoundPlayer
             voice.Rate = -3
             voice.SelectVoiceByHints(gender)
             voice.Volume = 100
+            AddHandler voice.SpeakCompleted, Sub(s, e) voice.Dispose()
             voice.SpeakAsync(str)
         Catch ex As Exception
             handleException(ex, CNST, "say: ")
