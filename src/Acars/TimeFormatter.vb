@@ -8,12 +8,13 @@ Module TimeFormatter
     ''' <returns>LT current date as String</returns>
     Public Function FormatLocalDateStamp() As String
         Dim rt As String = ""
+        Dim localNow As DateTime = Now
 
-        rt &= Now.Day.ToString("#00")
+        rt &= localNow.Day.ToString("#00")
         rt &= "-"
-        rt &= MonthName(Now.Month, True).ToString.ToUpper
+        rt &= MonthName(localNow.Month, True).ToString.ToUpper
         rt &= "-"
-        rt &= Now.Year
+        rt &= localNow.Year
 
         Return rt
     End Function
@@ -34,12 +35,13 @@ Module TimeFormatter
 
     Public Function FormatCompactUtc() As Object
         Dim rt As String = ""
+        Dim utcNow As DateTime = Now.ToUniversalTime
 
-        rt &= Now.ToUniversalTime.Year.ToString("#0000")
-        rt &= Now.ToUniversalTime.Month.ToString("#00")
-        rt &= Now.ToUniversalTime.Day.ToString("#00")
-        rt &= Now.ToUniversalTime.Hour.ToString("#00")
-        rt &= Now.ToUniversalTime.Minute.ToString("#00")
+        rt &= utcNow.Year.ToString("#0000")
+        rt &= utcNow.Month.ToString("#00")
+        rt &= utcNow.Day.ToString("#00")
+        rt &= utcNow.Hour.ToString("#00")
+        rt &= utcNow.Minute.ToString("#00")
 
         Return rt
     End Function
@@ -50,20 +52,22 @@ Module TimeFormatter
     ''' <returns>UTC current date as String</returns>
     Public Function FormatUtcDateStamp() As String
         Dim rt As String = ""
+        Dim utcNow As DateTime = Now.ToUniversalTime
 
-        rt &= Now.ToUniversalTime.Day.ToString("#00")
-        rt &= MonthName(Now.ToUniversalTime.Month, True).ToString.ToUpper
-        rt &= Now.ToUniversalTime.Year.ToString("#0000")
+        rt &= utcNow.Day.ToString("#00")
+        rt &= MonthName(utcNow.Month, True).ToString.ToUpper
+        rt &= utcNow.Year.ToString("#0000")
 
         Return rt
     End Function
 
     Public Function FormatLocalTime(Optional ByVal withoutDoubleDot As Boolean = False) As String
         Dim rt As String = ""
+        Dim localNow As DateTime = Now
 
-        rt &= Now.Hour.ToString("#00")
+        rt &= localNow.Hour.ToString("#00")
         rt &= If(withoutDoubleDot, "", ":")
-        rt &= Now.Minute.ToString("#00")
+        rt &= localNow.Minute.ToString("#00")
 
         Return rt
     End Function
@@ -102,8 +106,9 @@ Module TimeFormatter
             Dim str_date As String = ""
             Dim str_time As String = ""
             Dim result As String = ""
-            str_date = Now.Year.ToString & "/" & Now.Month.ToString("#00") & "/" & Now.Day.ToString("#00")
-            str_time = Now.Hour.ToString("#00") & ":" & Now.Minute.ToString("#00") & ":" & Now.Second.ToString("#00")
+            Dim localNow As DateTime = Now
+            str_date = localNow.Year.ToString & "/" & localNow.Month.ToString("#00") & "/" & localNow.Day.ToString("#00")
+            str_time = localNow.Hour.ToString("#00") & ":" & localNow.Minute.ToString("#00") & ":" & localNow.Second.ToString("#00")
             result = str_date & " (" & str_time & ")"
             Return result
         Catch ex As Exception
