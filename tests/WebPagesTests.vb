@@ -100,11 +100,14 @@ Public Class WebPagesTests
         Assert.Contains("SEAT 12C &nbsp; Ana Silva", page)
         Assert.DoesNotContain("${", page)
         Assert.Equal("OK", program.HttpGet("/ife?command=attendCall&seat=12c&request=WATER"))
+        'a seat without a passenger
+        Assert.Equal("OK", program.HttpGet("/ife?command=attendCall&seat=40K&request=CALL"))
         program.HttpGet("/prosim?command=writedataref&dataref=system.gates.B_SEATBELT_SIGN&value=True")
         Assert.Equal("OK", program.HttpGet("/ife?command=update&devicesoff=1"))
         Dim cabin = XElement.Parse(program.HttpGet("/ife/data.xml"))
         Dim calls = cabin.<attendCall>.<call>
         Assert.Equal({"12C", "Ana Silva", "WATER"}, {calls.@seat, calls.@name, calls.@request})
+        Assert.Equal({"40K", "", "CALL"}, {calls.Last.@seat, calls.Last.@name, calls.Last.@request})
         Assert.Equal("1", cabin.<seatBelt>.Value)
         Assert.Equal("1", cabin.<devicesOff>.Value)
         Assert.Equal("False", program.HttpGet("/ife?command=set&element=seatbelt&state=0"))

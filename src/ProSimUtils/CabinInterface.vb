@@ -80,7 +80,9 @@ Public Class CabinInterface
 
                         'Is this a reset request?
                         If dreq.ContainsKey("RESET") Then
-                            SeatCalls.Clear()
+                            SyncLock SeatCalls
+                                SeatCalls.Clear()
+                            End SyncLock
                             If updateData() Then
                                 res.ResponseString = "OK"
                             Else
@@ -203,7 +205,7 @@ Public Class CabinInterface
 
                 'Load and process ife.xml file
                 If IO.File.Exists(profilePath) = True Then
-                    If webRequest.ContainsKey("SEAT") Then htmlParams.Add("IFE.SEAT.NUMBER", webRequest("SEAT").ToUpper)
+                    If webRequest.ContainsKey("SEAT") Then htmlParams.Add("IFE.SEAT.NUMBER", Web.HttpUtility.HtmlEncode(webRequest("SEAT").ToUpper))
                     loadDefinitionFile(profilePath)
 
                     Dim pname As String = ""
@@ -262,7 +264,7 @@ Public Class CabinInterface
                     match = m.Groups(1).Value
                     'check if m.value is a key inside the _params (dictionary) object and replace the 'key' with the _params (value)
                     If _params.ContainsKey(match) Then
-                        tmp = Text.RegularExpressions.Regex.Replace(tmp, "\" + m.Value, _params(match))
+                        tmp = Text.RegularExpressions.Regex.Replace(tmp, "\" + m.Value, _params(match).Replace("$", "$$"))
                     End If
                 Next
             End If
@@ -299,6 +301,7 @@ Public Class CabinInterface
             Next
         Catch ex As Exception
             mySys.log.addlog(ex.ToString, clsLog.Level.FATAL, _module)
+            Throw
         End Try
     End Sub
 
@@ -354,11 +357,13 @@ Public Class CabinInterface
             xelm.RemoveAll()
 
             'clear and loop through seatcalls
-            For Each kvp As KeyValuePair(Of String, String) In SeatCalls
-                xelm.Add(New XElement("call", New XAttribute("seat", kvp.Key), _
-                                               New XAttribute("name", mysys.aircraft.seatMap.getseat(kvp.key).paxname), _
-                                               New XAttribute("request", kvp.Value)))
-            Next
+            SyncLock SeatCalls
+                For Each kvp As KeyValuePair(Of String, String) In SeatCalls
+                    xelm.Add(New XElement("call", New XAttribute("seat", kvp.Key), _
+                                                   New XAttribute("name", If(mysys.aircraft.seatMap.getseat(kvp.key).paxname, "")), _
+                                                   New XAttribute("request", kvp.Value)))
+                Next
+            End SyncLock
 
             xdoc.Save(path)
             data = Nothing
