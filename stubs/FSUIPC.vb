@@ -89,6 +89,12 @@ Namespace FSUIPC
             End SyncLock
         End Sub
 
+        Friend Shared Sub Unregister(ByVal group As String, ByVal o As IOffset)
+            SyncLock Memory
+                Groups(group).RemoveAll(Function(w) w.Target Is o)
+            End SyncLock
+        End Sub
+
         ' A control number written to 0x3110 (its parameter at 0x3114) is carried out by the sim once its group is written;
         ' the one the sim's state here answers to is the aircraft exit (66390), which moves the airstairs (0x2A48, 0 retracted - 100 extended)
         Friend Shared ControlWritten As Boolean
@@ -118,6 +124,7 @@ Namespace FSUIPC
     Public Class Offset(Of T)
         Implements IOffset
 
+        Private ReadOnly _group As String
         Private ReadOnly _address As Integer
         Private ReadOnly _length As Integer
         Private ReadOnly _writeOnly As Boolean
@@ -126,6 +133,7 @@ Namespace FSUIPC
         Private _synced() As Byte
 
         Public Sub New(ByVal dataGroupName As String, ByVal address As Integer, Optional ByVal length As Integer = 0, Optional ByVal isWriteOnly As Boolean = False)
+            _group = dataGroupName
             _address = address
             _writeOnly = isWriteOnly
             Select Case GetType(T)
@@ -168,6 +176,11 @@ Namespace FSUIPC
                 _set = True
             End Set
         End Property
+
+        ' Leaves its group: Process no longer writes or reads it
+        Public Sub Disconnect()
+            FSUIPCConnection.Unregister(_group, Me)
+        End Sub
 
         ' Written when Value was set, or a BitArray was changed in place
         Private Function Flush() As Boolean Implements IOffset.Flush

@@ -55,6 +55,9 @@ Public Class FlightSimTests
         program.HttpGet("/fs?command=keystroke&key=A&shift=2")
         Assert.Equal("1070", program.Fsuipc("R", "3110", "INTEGER"))
         Assert.Equal(CStr(Asc("A") + 512), program.Fsuipc("R", "3114", "INTEGER"))
+        program.HttpGet("/fs?command=keystroke&key=b")
+        Assert.Equal(CStr(Asc("B")), program.Fsuipc("R", "3114", "INTEGER"))
+        Assert.Equal("Invalid keystroke: AB", program.HttpGet("/fs?command=keystroke&key=AB"))
     End Sub
 
     <Fact>

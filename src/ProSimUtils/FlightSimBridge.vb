@@ -180,7 +180,7 @@ Partial Public Class FlightSimBridge
 
             Dim tas As Double = mTAS.Value / 128D
             Airdata.tas = Int(tas)
-            Dim gs As Double = Int(mGS.Value / &H10000) * 1.9438444924406046
+            Dim gs As Double = (mGS.Value / &H10000) * 1.9438444924406046
             Airdata.gs = Int(gs)
             Dim altitude As Double = mALT.Value * 3.2808399
             Airdata.altitude = Int(altitude)
@@ -317,7 +317,6 @@ Partial Public Class FlightSimBridge
 
             Info.FS = FSUIPCConnection.FlightSimVersionConnected.ToString()
             Info.FSUIPC = sim.FSUIPCversion
-            Info.status = 1
         Catch ex As Exception
 
             If Not Info.status = 2 Then log.addlog("OpenFSUIPC: " & ex.Message, clsLog.Level.FATAL, _classString)
@@ -464,7 +463,7 @@ Partial Public Class FlightSimBridge
                             dicSHIFT.Add(2, "CTRL")
                             dicSHIFT.Add(3, "CTRL+SHIFT")
                             log.addlog(String.Format("KEY: {0} - SHIFT CODE: {1}", _key, dicSHIFT(shift)), clsLog.Level.DEBUG, _classString)
-                            Dim mm As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(_key, "F(1[0-2]|[1-9])|RETURN|(\w)", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                            Dim mm As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(_key, "^(F(1[0-2]|[1-9])|RETURN|(\w))$", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                             If Not mm.Success Then
                                 log.addlog("Invalid keystroke: " & _key, clsLog.Level.[ERROR], _classString)
                                 Return "Invalid keystroke: " & _key
@@ -490,7 +489,7 @@ Partial Public Class FlightSimBridge
                                         key = 0
                                 End Select
                             Else
-                                key = Asc(_key)
+                                key = Asc(_key.ToUpper)
                             End If
                             If shift = "1" Or shift = "2" Or shift = "3" Then
                                 key += 256 * CInt(shift)
@@ -578,31 +577,38 @@ Partial Public Class FlightSimBridge
 
             Select Case type.ToUpper
                 Case "BYTE"
+                    If byteRead IsNot Nothing Then byteRead.Disconnect()
                     byteRead = New FSUIPC.Offset(Of Byte)("CustomByte", "&H" & offset)
                     FSUIPCConnection.Process("CustomByte")
                     Return byteRead.Value
                 Case "SHORT"
+                    If shortRead IsNot Nothing Then shortRead.Disconnect()
                     shortRead = New FSUIPC.Offset(Of Short)("CustomShort", "&H" & offset)
                     FSUIPCConnection.Process("CustomShort")
                     Return shortRead.Value
                 Case "INTEGER"
+                    If integerRead IsNot Nothing Then integerRead.Disconnect()
                     integerRead = New FSUIPC.Offset(Of Integer)("CustomInteger", "&H" & offset)
                     FSUIPCConnection.Process("CustomInteger")
                     Return integerRead.Value
 
                 Case "SINGLE"
+                    If singleRead IsNot Nothing Then singleRead.Disconnect()
                     singleRead = New FSUIPC.Offset(Of Single)("CustomSingle", "&H" & offset)
                     FSUIPCConnection.Process("CustomSingle")
                     Return singleRead.Value
                 Case "LONG"
+                    If longRead IsNot Nothing Then longRead.Disconnect()
                     longRead = New FSUIPC.Offset(Of Long)("CustomLong", "&H" & offset)
                     FSUIPCConnection.Process("CustomLong")
                     Return longRead.Value
                 Case "DOUBLE"
+                    If doubleRead IsNot Nothing Then doubleRead.Disconnect()
                     doubleRead = New FSUIPC.Offset(Of Double)("CustomDouble", "&H" & offset)
                     FSUIPCConnection.Process("CustomDouble")
                     Return doubleRead.Value
                 Case "STRING"
+                    If stringRead IsNot Nothing Then stringRead.Disconnect()
                     stringRead = New FSUIPC.Offset(Of String)("CustomString", "&H" & offset)
                     FSUIPCConnection.Process("CustomString")
                     Return stringRead.Value
@@ -627,31 +633,38 @@ Partial Public Class FlightSimBridge
             Select Case type.ToUpper
                 Case "BYTE"
 
+                    If byteRead IsNot Nothing Then byteRead.Disconnect()
                     byteRead = New FSUIPC.Offset(Of Byte)("CustomByte", "&H" & offset)
                     byteRead.Value = value
                     FSUIPCConnection.Process("CustomByte")
                 Case "SHORT"
 
+                    If shortRead IsNot Nothing Then shortRead.Disconnect()
                     shortRead = New FSUIPC.Offset(Of Short)("CustomShort", "&H" & offset)
                     shortRead.Value = value
                     FSUIPCConnection.Process("CustomShort")
                 Case "INTEGER"
+                    If integerRead IsNot Nothing Then integerRead.Disconnect()
                     integerRead = New FSUIPC.Offset(Of Integer)("CustomInteger", "&H" & offset)
                     integerRead.Value = value
                     FSUIPCConnection.Process("CustomInteger")
                 Case "SINGLE"
+                    If singleRead IsNot Nothing Then singleRead.Disconnect()
                     singleRead = New FSUIPC.Offset(Of Single)("CustomSingle", "&H" & offset)
                     singleRead.Value = value
                     FSUIPCConnection.Process("CustomSingle")
                 Case "LONG"
+                    If longRead IsNot Nothing Then longRead.Disconnect()
                     longRead = New FSUIPC.Offset(Of Long)("CustomLong", "&H" & offset)
                     longRead.Value = value
                     FSUIPCConnection.Process("CustomLong")
                 Case "DOUBLE"
+                    If doubleRead IsNot Nothing Then doubleRead.Disconnect()
                     doubleRead = New FSUIPC.Offset(Of Double)("CustomDouble", "&H" & offset)
                     doubleRead.Value = value
                     FSUIPCConnection.Process("CustomDouble")
                 Case "STRING"
+                    If stringRead IsNot Nothing Then stringRead.Disconnect()
                     stringRead = New FSUIPC.Offset(Of String)("CustomString", "&H" & offset)
                     stringRead.Value = value
                     FSUIPCConnection.Process("CustomString")
@@ -743,6 +756,7 @@ Partial Public Class FlightSimBridge
                             RaiseEvent ValueChanged(Value)
                         End If
                     Else
+                        lastValue = Value
                         RaiseEvent ValueChanged(Value)
                         initialized = True
                     End If
@@ -935,10 +949,10 @@ Partial Public Class FlightSimBridge
 
 
     ' ENGINES 1+2
-    Private ReadOnly mENG1n1 As New FSUIPC.Offset(Of Double)("Default", 2200)
-    Private ReadOnly mENG1n2 As New FSUIPC.Offset(Of Double)("Default", 2198)
-    Private ReadOnly mENG2n1 As New FSUIPC.Offset(Of Double)("Default", 2352)
-    Private ReadOnly mENG2n2 As New FSUIPC.Offset(Of Double)("Default", 2350)
+    Private ReadOnly mENG1n1 As New FSUIPC.Offset(Of Short)("Default", 2200)
+    Private ReadOnly mENG1n2 As New FSUIPC.Offset(Of Short)("Default", 2198)
+    Private ReadOnly mENG2n1 As New FSUIPC.Offset(Of Short)("Default", 2352)
+    Private ReadOnly mENG2n2 As New FSUIPC.Offset(Of Short)("Default", 2350)
 
     ' GW
     Dim GW As New FSUIPC.Offset(Of Double)("Default", 12480)
