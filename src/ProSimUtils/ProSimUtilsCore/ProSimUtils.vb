@@ -44,6 +44,10 @@ Public MustInherit Class ProSimUtilsService
 
     Public Sub dispose()
         mySYS.log.addlog(String.Format("Unloading {0} Service...", Me._serviceName), clsLog.Level.DEBUG, Me._serviceName)
+        If serviceTimer IsNot Nothing Then
+            serviceTimer.Stop()
+            serviceTimer.Dispose()
+        End If
         MyBase.Finalize()
     End Sub
     Private Sub QueT()
@@ -398,7 +402,7 @@ Public Class weather
             OVC
         End Enum
         Public Property baseHight As String
-        Public Property type As cloudLayer
+        Public Property type As layerType
     End Class
 End Class
 #End Region
