@@ -41,7 +41,7 @@ Public Class XmlResponder
 
             'set attributes
             For Each key In HttpUtility.ParseQueryString(u.Query).AllKeys
-                If IsNothing(key) Then Exit For
+                If IsNothing(key) Then Continue For
                 q.Add(New XAttribute(key, HttpUtility.ParseQueryString(u.Query).Get(key)))
             Next
 
