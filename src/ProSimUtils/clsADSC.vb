@@ -95,7 +95,8 @@ Public Class clsADSC
                     Dim queryItems As String() = _query.Split("&")
 
                     For Each query As String In queryItems
-                        queryList.Add(New KeyValuePair(Of String, String)(query.Split("=")(0), query.Split("=")(1)))
+                        Dim parts As String() = query.Split("=")
+                        queryList.Add(New KeyValuePair(Of String, String)(parts(0), If(parts.Length > 1, parts(1), "")))
                     Next
 
                     For Each kvp As KeyValuePair(Of String, String) In queryList
@@ -353,6 +354,12 @@ Public Class clsADSC
 #Region "TERMINATE"
 
     Public Sub dispose()
+        If serviceTimer IsNot Nothing Then
+            serviceTimer.Stop()
+            serviceTimer.Dispose()
+        End If
+        Timer1.Stop()
+        Timer1.Dispose()
         MyBase.Finalize()
     End Sub
 
