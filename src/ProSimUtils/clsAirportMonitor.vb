@@ -129,7 +129,7 @@ Public Class clsAirportMonitor
                     Dim key As String = m.Groups(1).Value
 
                     If variables.ContainsKey(key) = True Then
-                        result = Regex.Replace(result, "\" & m.Value, variables(key))
+                        result = Regex.Replace(result, "\" & m.Value, variables(key).Replace("$", "$$"))
                     End If
 
                 Next
@@ -174,6 +174,7 @@ Public Class clsAirportMonitor
 
         Catch ex As Exception
             log.addlog(ex.ToString, clsLog.Level.FATAL, _module)
+            Throw
         End Try
 
     End Sub
