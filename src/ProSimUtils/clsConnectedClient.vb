@@ -30,6 +30,7 @@ Public Class clsConnectedClient
     End Sub
 
     Public Sub [stop]()
+        If mClient IsNot Nothing Then mClient.Close()
         mThread = Nothing
         mClient = Nothing
     End Sub
@@ -50,6 +51,8 @@ Public Class clsConnectedClient
             Dim bytesRead As Integer
             Dim buffer(255) As Byte
             Dim encMsg As String
+            Dim decoder As Decoder = System.Text.Encoding.UTF8.GetDecoder()
+            Dim chars(System.Text.Encoding.UTF8.GetMaxCharCount(buffer.Length)) As Char
             Dim sb As New System.Text.StringBuilder
 
             While True
@@ -58,7 +61,7 @@ Public Class clsConnectedClient
 
                 If bytesRead > 0 Then
                     ' process one message (or more) or concatenate partial message
-                    encMsg = System.Text.Encoding.UTF8.GetString(buffer, 0, bytesRead)
+                    encMsg = New String(chars, 0, decoder.GetChars(buffer, 0, bytesRead, chars, 0))
                     If encMsg.IndexOf(MesgDelimiter) > -1 Then
                         ' message end delimiter found
                         ' we may receive a partial message, a complete message or several messages
