@@ -89,7 +89,7 @@ Public Class clsFDR
         End Function
 
         Public Sub Refresh()
-            Refresh()
+            CaptureAirdata()
         End Sub
 
         Public Structure Timing
