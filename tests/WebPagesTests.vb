@@ -79,6 +79,9 @@ Public Class WebPagesTests
         Assert.Equal("320", gate.<windDirection>.Value) 'the destination's METAR
         Assert.Equal("18", gate.<temperatureC>.Value)
         Assert.Equal("FNC+PXO BOARDING", gate.<marquee>.Value)
+        'a destination that is not in the airports table updates the flight all the same
+        Assert.Equal("OK", program.HttpGet(data.Replace("destinationIATA=FNC", "destinationIATA=ZZZ").Replace("flightNumber=1234", "flightNumber=4321")))
+        Assert.Equal("4321", XElement.Parse(program.HttpGet("/gatemonitor/data.xml")).<flightNumber>.Value)
         Assert.Contains("Missing or invalid key [status]", program.HttpGet("/gatemonitor?command=control&update=status"))
         Assert.Equal("9001", ErrorId(program.HttpGet("/gatemonitor")))
     End Sub

@@ -267,7 +267,10 @@ Public Class clsGateMonitor
 
                     If Not IsNothing(requestMode) Then config.hx("GateMonitor.Mode", If(requestMode = "AUTO", "AUTO", "MANUAL"))
 
-                    Select Case requestType.ToLower
+                    Select Case If(requestType, "").ToLower
+                        Case ""
+                            response.ResponseString = If(IsNothing(requestMode), "Unknown update command", "OK")
+
                         Case "data"
                             Dim result As Dictionary(Of String, String) = validateHTTPRequest(request, {"airlineICAO", "airlineIATA", "airlineName", "flightNumber", "STD", "destinationIATA", "destinationICAO", "destinationName", "destinationCity"}, True, True)
 
@@ -472,21 +475,33 @@ Public Class clsGateMonitor
             '*** collect weather data for flight updates
             Select Case type
                 Case dataType.FLIGHT
-                    Dim ICAO As String = mySYS.DATABASE.tables("airports").table.Select(String.Format("airportIATA='{0}'", Replace(data("destinationIATA"), "'", "''")))(0)("airportICAO")
+                    Dim airportRows As DataRow() = mySYS.DATABASE.tables("airports").table.Select(String.Format("airportIATA='{0}'", Replace(data("destinationIATA"), "'", "''")))
 
-                    weather = New clsWeatherHelper(mySYS.WeatherService.getMETAR(New ArrayList({ICAO}))).process()("PRESENT")
+                    If airportRows.Any Then
+                        Dim ICAO As String = airportRows(0)("airportICAO")
 
-                    writeXML(xmlRoot, "windDirection", If(IsNothing(weather.wind.direction), 0, weather.wind.direction))
-                    writeXML(xmlRoot, "windIntensity", If(IsNothing(weather.wind.intensity), 0, weather.wind.intensity))
-                    writeXML(xmlRoot, "windUnit", If(IsNothing(weather.wind.unit), 0, weather.wind.unit))
+                        Try
+                            weather = New clsWeatherHelper(mySYS.WeatherService.getMETAR(New ArrayList({ICAO}))).process()("PRESENT")
+                        Catch ex As Exception
+                            log.addlog("Weather data not available: " & ex.Message, clsLog.Level.WARN, _module)
+                        End Try
+                    Else
+                        log.addlog(String.Format("Airport {0} not found in database", data("destinationIATA")), clsLog.Level.WARN, _module)
+                    End If
 
-                    Dim temperature As New mdlUtils.Temperature()
-                    temperature.Celsius = If(weather.temperature.ToUpper.StartsWith("M"), weather.temperature.ToUpper.Replace("M", "-"), weather.temperature)
+                    If Not IsNothing(weather.temperature) Then
+                        writeXML(xmlRoot, "windDirection", If(IsNothing(weather.wind.direction), 0, weather.wind.direction))
+                        writeXML(xmlRoot, "windIntensity", If(IsNothing(weather.wind.intensity), 0, weather.wind.intensity))
+                        writeXML(xmlRoot, "windUnit", If(IsNothing(weather.wind.unit), 0, weather.wind.unit))
 
-                    writeXML(xmlRoot, "temperatureC", temperature.Celsius)
-                    writeXML(xmlRoot, "temperatureF", temperature.Fahrenheit)
+                        Dim temperature As New mdlUtils.Temperature()
+                        temperature.Celsius = If(weather.temperature.ToUpper.StartsWith("M"), weather.temperature.ToUpper.Replace("M", "-"), weather.temperature)
 
-                    writeXML(xmlRoot, "weatherIcon", weather.icon)
+                        writeXML(xmlRoot, "temperatureC", temperature.Celsius)
+                        writeXML(xmlRoot, "temperatureF", temperature.Fahrenheit)
+
+                        writeXML(xmlRoot, "weatherIcon", weather.icon)
+                    End If
 
                     If config.hx("GateMonitor.Mode") = "AUTO" Then
                         writeXML(xmlRoot, "status", data("status"))
@@ -538,11 +553,11 @@ Public Class clsGateMonitor
                 If File.Exists(xmlPath) Then
                     'add parameters to the dictionary
                     If result.ContainsKey("TERMINAL") Then    'handle TERMINAL parameter
-                        dictionary.Add("GATEMONITOR.GATE.TERMINAL", result("TERMINAL").ToUpper)
+                        dictionary.Add("GATEMONITOR.GATE.TERMINAL", System.Web.HttpUtility.HtmlEncode(result("TERMINAL").ToUpper))
                     End If
 
                     If result.ContainsKey("GATE") Then        'handle GATE parameter
-                        dictionary.Add("GATEMONITOR.GATE.NUMBER", result("GATE").ToUpper)
+                        dictionary.Add("GATEMONITOR.GATE.NUMBER", System.Web.HttpUtility.HtmlEncode(result("GATE").ToUpper))
                     End If
 
                     loadVariables(xmlPath)
@@ -594,7 +609,7 @@ Public Class clsGateMonitor
                     variableName = matchData.Groups(1).Value
 
                     If collection.ContainsKey(variableName) Then
-                        replacedData = Regex.Replace(replacedData, "\" & matchData.Value, collection(variableName))
+                        replacedData = Regex.Replace(replacedData, "\" & matchData.Value, If(collection(variableName), "").Replace("$", "$$"))
                     End If
                 Next
 
@@ -629,6 +644,7 @@ Public Class clsGateMonitor
 
         Catch ex As Exception
             log.addlog(ex.ToString, clsLog.Level.FATAL, _module)
+            Throw
         End Try
     End Sub
 
