@@ -18,7 +18,7 @@ Public Class clsHTMLHelper
         End Sub
 
         Public Function getHeader() As String
-            hhh += "<head>" + vbNewLine
+            hhh = "<head>" + vbNewLine
             hhh += h + vbNewLine
             hhh += "</head>" + vbNewLine
 
@@ -35,7 +35,7 @@ Public Class clsHTMLHelper
     End Function
 
     Public Function getHtmlDoc() As String
-        doc += "<html>" + vbNewLine
+        doc = "<html>" + vbNewLine
         doc += header.getHeader
         doc += body
         doc += "</html>"
