@@ -133,6 +133,8 @@ Public Class clsLandPerformance
                 mySYS.Log.addlog("Results parsed ", clsLog.Level.DEBUG, MODULE_NAME)
             Catch ex As Exception
                 handleException(ex, MODULE_NAME, "LandResult:parseResult")
+                Me.OK = False
+                Me.errorMessage = "UNKNOWN ERROR: " & ex.Message
             End Try
         End Sub
     End Structure
@@ -201,14 +203,14 @@ Public Class clsLandPerformance
             tpl = tpl.Replace("{PRESSURE}", _LInfo.pressure)
 
             If lResult.XW < 0 Then
-                lResult.XW = lResult.XW * -1
-                tpl = tpl.Replace("{XW}", lResult.XW & "KT XW(L)")
+                Dim xwLeft As Integer = lResult.XW * -1
+                tpl = tpl.Replace("{XW}", xwLeft & "KT XW(L)")
             Else
                 tpl = tpl.Replace("{XW}", lResult.XW & "KT XW(R)")
             End If
             If lResult.HW < 0 Then
-                lResult.HW = lResult.HW * -1
-                tpl = tpl.Replace("{HW}", lResult.HW & "KT TW")
+                Dim tailwind As Integer = lResult.HW * -1
+                tpl = tpl.Replace("{HW}", tailwind & "KT TW")
             Else
                 tpl = tpl.Replace("{HW}", lResult.HW & "KT HW")
             End If
@@ -233,17 +235,17 @@ Public Class clsLandPerformance
 
             'Tempo shorten
 
-            _LInfo.shortbegin = Math.Round(Acars.UnitConverter.FeetToMeters(convert2local(_LInfo.shortbegin)))
-            If CDbl(_LInfo.shortbegin) > 0 Then
+            Dim shortMeters As Integer = Math.Round(Acars.UnitConverter.FeetToMeters(convert2local(_LInfo.shortbegin)))
+            If shortMeters > 0 Then
                 Dim shortening As String = ""
                 shortening &= "TEMPO RWY SHORTENING" & vbNewLine
-                shortening &= _LInfo.shortbegin & " M" & vbNewLine
+                shortening &= shortMeters & " M" & vbNewLine
                 shortening &= "************************"
                 tpl = tpl.Replace("{RWYSHORT}", shortening)
             Else
                 tpl = tpl.Replace("{RWYSHORT}" & vbNewLine, "")
             End If
-            tpl = tpl.Replace("{RWYAVL}", lResult.distAvailable - CInt(_LInfo.shortbegin))
+            tpl = tpl.Replace("{RWYAVL}", lResult.distAvailable - shortMeters)
             tpl = tpl.Replace("{RWYREQ}", lResult.distREQ)
             tpl = tpl.Replace("{RWYACT}", lResult.distACT)
             tpl = tpl.Replace("{MARGIN}", lResult.distMargin)
