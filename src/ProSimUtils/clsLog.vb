@@ -91,8 +91,8 @@ Public Class clsLog
             If lvl < minLevel Then Exit Sub
             SyncLock logCollection
                 logCollection.Rows.Add(logCounter, Acars.TimeFormatter.FormatTimestamp(), Threading.Thread.CurrentThread.ManagedThreadId, lvl, [module], msg)
+                logCounter = logCounter + 1
             End SyncLock
-            logCounter = logCounter + 1
 
             Dim ss() As String = msg.Split(Environment.NewLine.ToCharArray)
             enqueue(ss(0))
@@ -199,13 +199,15 @@ Public Class clsLog
             Dim sw1 As New IO.StreamWriter(fs1)
             sw1.Close()
             fs1.Close()
-            Dim fs As New IO.FileStream(logFolder & fname,
+            Using fs As New IO.FileStream(logFolder & fname,
                       IO.FileMode.Append, IO.FileAccess.Write)
-            Dim sw As New IO.StreamWriter(fs)
+                Using sw As New IO.StreamWriter(fs)
 
-            addlog("Saving Log...bye!", Level.INFO)
-            sw.Write(getLog())
-            sw.Close()
+                    addlog("Saving Log...bye!", Level.INFO)
+                    sw.Write(getLog())
+                    sw.Close()
+                End Using
+            End Using
         Catch ex As Exception
             MsgBox("Unable to save log to file", vbOKOnly + vbInformation)
         End Try
@@ -234,8 +236,7 @@ Public Class clsLog
         Try
             If IO.Directory.Exists(d) Then
                 addlog("Log directory found. Deleting files...", Level.VERB, _module)
-                purgeFiles(d)
-                Return True
+                Return purgeFiles(d)
             Else
                 addlog("Log directory not found. Nothing to do.", Level.VERB, _module)
                 Return True
@@ -284,7 +285,9 @@ Public Class clsLog
             Select Case command.ToLower
                 Case "feed"
                     Dim entries As String()
-                    entries = logQueue.ToArray
+                    SyncLock logQueue
+                        entries = logQueue.ToArray
+                    End SyncLock
                     Array.Reverse(entries)
                     httpResp.ResponseString = clsHTMLHelper.fromArray(entries, "log-feed", "log-feed-entry").ToString
                     httpResp.ContentType = "text/xml"
