@@ -151,6 +151,9 @@ Public Class AcarsTests
         Assert.DoesNotContain("PRINT ME PLEASE", program.HttpGet("/virtualpaper"))
         Assert.Equal("", program.HttpGet("/message?command=print&queue=0&message=" & id))
         Assert.Contains("PRINT ME PLEASE", program.HttpGet("/virtualpaper"))
+        'the queue by the name that the message list shows
+        Assert.Equal("", program.HttpGet("/message?command=print&queue=AOC&message=" & id))
+        Assert.Equal(2, Regex.Matches(program.HttpGet("/virtualpaper"), "PRINT ME PLEASE").Count)
     End Sub
 
 End Class

@@ -121,7 +121,7 @@ Public Class clsMessages
 
                     Dim id As String = HttpUtility.ParseQueryString(request.Query).Get("message")
 
-                    PSUqueue.Item(queue).print(id)
+                    PSUqueue.Item(CType([Enum].Parse(GetType(DataLinkQueues), queue, True), DataLinkQueues)).print(id)
                     result = ""
                 Case "send"
                     Dim data As String = HttpUtility.ParseQueryString(request.Query).Get("text").ToUpper
@@ -280,7 +280,8 @@ Public Class clsMessages
                 End If
             End If
         Catch ex As Exception
-            mySYS.log.addlog(String.Format("Unable to data packet: ", msg), clsLog.Level.FATAL, moduleName)
+            mySYS.log.addlog(String.Format("Unable to send data packet {0} ({1}), sending back to queue: {2}", msg.ProSimMessageID, msg.data, ex.ToString), clsLog.Level.FATAL, moduleName)
+            send2DataBuffer(msg)
         End Try
     End Sub
 
