@@ -30,9 +30,11 @@ Public Class clsPSUServer
 
     Public Function listOfConnectedClients() As List(Of String)
         Dim ret As New List(Of String)
-        For Each c In mConnectedClients
-            ret.Add(c.clientName)
-        Next
+        SyncLock mConnectedClients
+            For Each c In mConnectedClients
+                ret.Add(c.clientName)
+            Next
+        End SyncLock
         Return ret
     End Function
 
@@ -41,7 +43,9 @@ Public Class clsPSUServer
             Dim client As TcpClient = mTcpListener.AcceptTcpClient()
             Dim newClientConnected As New clsConnectedClient(client)
             AddHandler newClientConnected.dataReceived, AddressOf ReceivedData
-            mConnectedClients.Add(newClientConnected)
+            SyncLock mConnectedClients
+                mConnectedClients.Add(newClientConnected)
+            End SyncLock
             newClientConnected.start()
         End While
     End Sub
@@ -95,12 +99,14 @@ Public Class clsPSUServer
 
     Private Function FindClientByName(n As String) As clsConnectedClient
         Dim r As clsConnectedClient
-        For Each c In mConnectedClients
-            If c.clientName = n Then
-                r = c
-                Return r
-            End If
-        Next
+        SyncLock mConnectedClients
+            For Each c In mConnectedClients
+                If c.clientName = n Then
+                    r = c
+                    Return r
+                End If
+            Next
+        End SyncLock
         Return Nothing
     End Function
 
