@@ -8,8 +8,10 @@ Public Class clsRefuel
 
     Private myTCB As New System.Threading.TimerCallback(AddressOf RefuelAircraft)
 
+    Private myTimer As System.Threading.Timer
+
     Public Sub New()
-        Dim myTimer As New System.Threading.Timer(myTCB, Nothing, 0, 1000)
+        myTimer = New System.Threading.Timer(myTCB, Nothing, 0, 1000)
     End Sub
 
     Private Sub RefuelAircraft()
