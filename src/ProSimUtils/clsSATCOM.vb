@@ -66,7 +66,7 @@ Public Class clsSATCOM
             If CBool(mySYS.config.getKey("ACARS.SATCOMEnabled")) Then
                 mySYS.log.addlog("Loading SATCOM module...", clsLog.Level.INFO, MODULE_NAME)
 
-                SATCOM_DIRECTORY = New Dictionary(Of String, DirectoryEntry)
+                SATCOM_DIRECTORY = New Dictionary(Of String, DirectoryEntry)(StringComparer.OrdinalIgnoreCase)
                 Me.loadDirectory()
                 'log in to skype
                 Me.skypeClient = New Skype
@@ -231,7 +231,7 @@ Public Class clsSATCOM
     Private Function removeEntry(ByVal alias_ As String) As Boolean
         Try
             Dim document As XDocument = XDocument.Load(Me.dirFile)
-            For Each entry In document.Element("directory").Elements
+            For Each entry In document.Element("directory").Elements.ToList
                 If entry.Attribute("alias").Value = alias_ Then entry.Remove()
             Next
             'Save changes
