@@ -308,7 +308,7 @@ Public Class XmlResponder
             xmlError.Add(New XElement("message", errMsg))
             xmlError.Add(New XElement("description", errDesc))
         Else
-            If mySYS.status.applicationMessages.ContainsKey(errID) Then
+            If mySYS.status.applicationMessages IsNot Nothing AndAlso mySYS.status.applicationMessages.ContainsKey(errID) Then
                 xmlError.Add(New XElement("id", mySYS.status.applicationMessages(errID).id))
                 xmlError.Add(New XElement("message", mySYS.status.applicationMessages(errID).message & If(errMsg <> "", vbCrLf & errMsg, "")))
                 xmlError.Add(New XElement("description", mySYS.status.applicationMessages(errID).description & If(errDesc <> "", vbCrLf & errDesc, "")))

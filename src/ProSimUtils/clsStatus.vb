@@ -78,7 +78,7 @@ Public Class clsStatus
 
             xe = <messages/>
             For Each message As Integer In mylist
-                If mySYS.status.applicationMessages.ContainsKey(message) Then
+                If mySYS.status.applicationMessages IsNot Nothing AndAlso mySYS.status.applicationMessages.ContainsKey(message) Then
                     x = <message type=<%= mySYS.status.applicationMessages(message).type.ToString %>>
                             <Id><%= mySYS.status.applicationMessages(message).id %></Id>
                             <Message><%= mySYS.status.applicationMessages(message).message %></Message>
