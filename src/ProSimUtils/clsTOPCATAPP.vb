@@ -75,6 +75,7 @@ Public Class clsTOPCATAPP
     End Function
 
     Private Shared Function GetChildWindows(ByVal parent As IntPtr) As IntPtr()
+        ChildrenList.Clear()
         Dim result = GCHandle.Alloc(ChildrenList)
         Try
             Dim childProc As New EnumWindowProcess(AddressOf CallBackPtr)
@@ -191,8 +192,8 @@ Public Class clsTOPCATAPP
     Public Function WriteTextBox(ByVal msg As String, ByRef handler As IntPtr) As Boolean
         SendMessage(handler, &HC, 0, msg)
         Threading.Thread.Sleep(100)
-        SendMessage(handler, &H100, &HD, CInt(&H0))
-        SendMessage(handler, &H101, &HD, CInt(&H0))
+        SendMessage(handler, &H100, &HD, Nothing)
+        SendMessage(handler, &H101, &HD, Nothing)
         Return True
     End Function
 
