@@ -69,14 +69,14 @@ Public Class clsTakeOffPerformance
             tpl = tpl.Replace("{VR}", TOres.VR)
             tpl = tpl.Replace("{V2}", TOres.V2)
             If TOres.XW < 0 Then
-                TOres.XW = TOres.XW * -1
-                tpl = tpl.Replace("{XW}", TOres.XW & "KT XW(L)")
+                Dim xwLeft As Integer = TOres.XW * -1
+                tpl = tpl.Replace("{XW}", xwLeft & "KT XW(L)")
             Else
                 tpl = tpl.Replace("{XW}", TOres.XW & "KT XW(R)")
             End If
             If TOres.HW < 0 Then
-                TOres.HW = TOres.HW * -1
-                tpl = tpl.Replace("{HW}", TOres.HW & "KT TW")
+                Dim tailwind As Integer = TOres.HW * -1
+                tpl = tpl.Replace("{HW}", tailwind & "KT TW")
             Else
                 tpl = tpl.Replace("{HW}", TOres.HW & "KT HW")
             End If
@@ -94,18 +94,18 @@ Public Class clsTakeOffPerformance
             tpl = tpl.Replace("{TRIM1}", mySYS.Aircraft.wb.macToTrim(5, cg, toWeight).ToString("##.##"))
             tpl = tpl.Replace("{TRIM2}", mySYS.Aircraft.wb.macToTrim(10, cg, toWeight).ToString("##.##"))
 
-            toInfo.shortbegin = Math.Round(UnitConverter.FeetToMeters(convert2local(toInfo.shortbegin)))
-            toInfo.shortend = Math.Round(UnitConverter.FeetToMeters(convert2local(toInfo.shortend)))
+            Dim shortbeginM As Double = Math.Round(UnitConverter.FeetToMeters(convert2local(toInfo.shortbegin)))
+            Dim shortendM As Double = Math.Round(UnitConverter.FeetToMeters(convert2local(toInfo.shortend)))
 
-            If toInfo.shortbegin > 0 Or toInfo.shortend > 0 Then
+            If shortbeginM > 0 Or shortendM > 0 Then
                 Dim shortrwy As String = ""
                 shortrwy &= "************************" & ControlChars.CrLf
                 shortrwy &= "TEMPO RWY SHORTENING" & ControlChars.CrLf
-                If toInfo.shortbegin > 0 Then
-                    shortrwy &= toInfo.shortbegin & " M FROM RWY HEAD" & ControlChars.CrLf
+                If shortbeginM > 0 Then
+                    shortrwy &= shortbeginM & " M FROM RWY HEAD" & ControlChars.CrLf
                 End If
-                If toInfo.shortend > 0 Then
-                    shortrwy &= toInfo.shortend & " M FROM RWY END" & ControlChars.CrLf
+                If shortendM > 0 Then
+                    shortrwy &= shortendM & " M FROM RWY END" & ControlChars.CrLf
                 End If
                 shortrwy &= "************************"
                 tpl = tpl.Replace("{RWYSHORT}", shortrwy)
@@ -314,6 +314,8 @@ Public Class clsTakeOffPerformance
 
             Catch ex As Exception
                 handleException(ex, _calledclass, "TOresult:parseResult")
+                OK = False
+                errorMessage = "UNKNOWN ERROR: " & ex.Message
             End Try
         End Sub
     End Structure
