@@ -14,6 +14,7 @@ Public Class clsIVAO
     Public ClosestStations As Generic.Dictionary(Of String, String())
     Public Info As _INFO
     Public IVAP As clsIVAP
+    Private ReadOnly whazzupLock As New Object
 
     Private Function getClosestStations() As Boolean
         Try
@@ -33,7 +34,10 @@ Public Class clsIVAO
 
             Dim sExpr As String = "^([A-Z]{2,4})_(\w+_)?(DEL|GND|TWR|APP|DEP|CTR)"
             If fileExists(fileStatusTXT) Then
-                Dim lines() As String = IO.File.ReadAllLines(fileStatusTXT)
+                Dim lines() As String
+                SyncLock whazzupLock
+                    lines = IO.File.ReadAllLines(fileStatusTXT)
+                End SyncLock
                 For Each line In lines
                     Dim m As Match = Regex.Match(line, sExpr, RegexOptions.Singleline)
                     If m.Success Then
@@ -109,7 +113,9 @@ Public Class clsIVAO
             My.Computer.Network.DownloadFile(Info.whazzupPath, temp & "\ivao.whazzup_", "", "", False, 30000, True)
             System.Threading.Thread.Sleep(100)
             If IO.File.Exists(temp & "\ivao.whazzup_") Then
-                IO.File.Copy(temp & "\ivao.whazzup_", temp & "\ivao.whazzup.txt", True)
+                SyncLock whazzupLock
+                    IO.File.Copy(temp & "\ivao.whazzup_", temp & "\ivao.whazzup.txt", True)
+                End SyncLock
                 Info.status = STATUS.OK
                 If Info.message Is Nothing OrElse Not Info.message.Contains("WHAZZUP OK") Then Info.message = Info.message & vbCrLf & "WHAZZUP OK"
             End If

@@ -18,6 +18,7 @@ Public Class clsVATSIM
     Public Info As _INFO
     Public VATClient As clsVatsimClient
     Public vPilot As clsvPilot
+    Private ReadOnly whazzupLock As New Object
 
     Private Function getClosestStations() As Boolean
         Try
@@ -37,7 +38,10 @@ Public Class clsVATSIM
 
             Dim sExpr As String = "^([A-Z]{2,4})_(\w+_)?(DEL|GND|TWR|APP|DEP|CTR)"
             If fileExists(fileStatusTXT) Then
-                Dim lines() As String = IO.File.ReadAllLines(fileStatusTXT)
+                Dim lines() As String
+                SyncLock whazzupLock
+                    lines = IO.File.ReadAllLines(fileStatusTXT)
+                End SyncLock
                 For Each line In lines
                     Dim m As Match = Regex.Match(line, sExpr, RegexOptions.Singleline)
                     If m.Success Then
@@ -115,7 +119,9 @@ Public Class clsVATSIM
             My.Computer.Network.DownloadFile(Info.whazzupPath, temp & "\vatsim.whazzup_", "", "", False, 30000, True)
             System.Threading.Thread.Sleep(100)
             If IO.File.Exists(temp & "\vatsim.whazzup_") Then
-                IO.File.Copy(temp & "\vatsim.whazzup_", temp & "\vatsim.whazzup.txt", True)
+                SyncLock whazzupLock
+                    IO.File.Copy(temp & "\vatsim.whazzup_", temp & "\vatsim.whazzup.txt", True)
+                End SyncLock
                 Info.status = STATUS.OK
                 If Info.message Is Nothing OrElse Not Info.message.Contains("WHAZZUP OK") Then Info.message = Info.message & vbCrLf & "WHAZZUP OK"
             End If
@@ -591,6 +597,7 @@ Public Class clsVATSIM
         End Function
 
         Private Shared Function GetChilds(handle As IntPtr) As IntPtr()
+            ChildrenList.Clear()
             Dim gch As GCHandle = GCHandle.Alloc(ChildrenList)
             Try
                 EnumChildWindows(handle, AddressOf EnumWindowTB, GCHandle.ToIntPtr(gch))
