@@ -133,6 +133,12 @@ Public Class WeatherTests
         Assert.Contains("VISIBILITY 1200 METERS", atis)
         Assert.Contains("RUNWAY 03 1000 METERS, INCREASING", atis)
         Assert.Contains("QNH 0998", atis)
+        'a fraction of a statute mile, a thunderstorm without precipitation, and remarks that are no present weather
+        atis = program.HttpGet("/atis?command=generate&metar=" & Uri.EscapeDataString("KJFK 011000Z 24010KT 1/2SM VCTS FG OVC002 18/17 A2992 RMK AO2 RAB15 LTG DSNT"))
+        Assert.Contains("VISIBILITY 1/2 STATUTE MILES", atis)
+        Assert.Contains("THUNDERSTORM IN THE VICINITY", atis)
+        Assert.DoesNotContain("RAIN", atis)
+        Assert.DoesNotContain("DUSTSTORM", atis)
 
         program.WeatherSource("online")
         'the transition altitude of LPFR at the simulator (6000) and its QNH 1019 give level 65

@@ -237,9 +237,9 @@ Public Class clsWeatherHelper
                         End If
 
                         'extraction du temps présent
-                        pattern = "(\-|\+)?(VC)?(MI|BC|PR|DR|BL|SH|TS|FZ)?((DZ|RA|SN|SG|IC|PL|GR|GS|UP)|(BR|FG|FU|VA|DU|SA|HZ)|(PO|SQ|FC|SS|DS))"
+                        pattern = "(?=[-+]?(?:VC)?(?:MI|BC|PR|DR|BL|SH|TS|FZ|DZ|RA|SN|SG|IC|PL|GR|GS|UP|BR|FG|FU|VA|DU|SA|HZ|PO|SQ|FC|SS|DS))(\-|\+)?(VC)?(MI|BC|PR|DR|BL|SH|TS|FZ)?((DZ|RA|SN|SG|IC|PL|GR|GS|UP)|(BR|FG|FU|VA|DU|SA|HZ)|(PO|SQ|FC|SS|DS))?"
                         Dim matches As MatchCollection = Regex.Matches(part, pattern)
-                        If matches.Count > 0 And Not part.StartsWith("RE") Then
+                        If matches.Count > 0 And Not part.StartsWith("RE") And Regex.IsMatch(part, "^(?:" & pattern & ")+$") Then
                             For Each m As Match In matches
                                 Dim w As New ProSimUtilsCore.METAR._weather
                                 w.precipitation = New ArrayList
@@ -341,7 +341,7 @@ Public Class clsWeatherHelper
             Next
 
             'tentative d'extraction de la visibilité là où c'est pas standard en metar (milles en US)
-            pattern = "(\d{1,2}|\d{1}\s\d\/\d)SM"
+            pattern = "(?<![\d\/])(\d{1,2}|\d{1}\s\d\/\d|\d\/\d{1,2})SM"
             result = Regex.Match(METARtext, pattern)
             If result.Success Then
                 Present.visibility.StatuteMiles = True
