@@ -110,15 +110,19 @@ Partial Public Class frmACARSEditor
         Try
             ACARSProfiles = New SortedDictionary(Of String, String)
             For Each f As String In Directory.GetFiles(mySYS.config.hx("ProSim737.Folder") & "/ACARS", "*.xml")
-                xml = File.ReadAllText(f)
-                match = Regex.Match(xml, "(<acars)[\w\W\s]*(<\/acars>)")
-                If (match.Success) Then
-                    xml = match.Value
-                    elem = XElement.Parse(xml)
-                    If Not IsNothing(elem.Attribute("id")) Then
-                        ACARSProfiles.Add(elem.Attribute("id").Value, xml)
+                Try
+                    xml = File.ReadAllText(f)
+                    match = Regex.Match(xml, "(<acars)[\w\W\s]*(<\/acars>)")
+                    If (match.Success) Then
+                        xml = match.Value
+                        elem = XElement.Parse(xml)
+                        If Not IsNothing(elem.Attribute("id")) Then
+                            ACARSProfiles.Add(elem.Attribute("id").Value, xml)
+                        End If
                     End If
-                End If
+                Catch ex As Exception
+                    MsgBox(ex.ToString())
+                End Try
             Next
 
             ' update listbox
@@ -143,6 +147,7 @@ Partial Public Class frmACARSEditor
         If ACARSProfiles.ContainsKey(profileID) Then
             ' load all pages
             For Each elem In XElement.Parse(ACARSProfiles.Item(profileID)).Elements("page")
+                If IsNothing(elem.Attribute("id")) Then Continue For
                 If acarsPages.ContainsKey(elem.Attribute("id").Value) Then
                     MsgBox("Duplicated page ID found: " & elem.Attribute("id").Value)
                 Else
@@ -186,7 +191,7 @@ Partial Public Class frmACARSEditor
     Public Sub retrieveVariables(page As XElement)
         Dim match As Match
         For Each elem As XElement In page.Elements()
-            match = Regex.Match(elem.Name.LocalName, "(lsk)[1-6]{1}(r|l){1}")
+            match = Regex.Match(elem.Name.LocalName, "(lsk)[1-6]{1}(r|l){1}", RegexOptions.IgnoreCase)
             If match.Success Then
                 If Not IsNothing(elem.Attribute("input")) AndAlso (Not acarsData.ContainsKey(elem.Attribute("input"))) Then
                     acarsData.Add(elem.Attribute("input").Value, "")
@@ -217,9 +222,10 @@ Partial Public Class frmACARSEditor
     End Sub
 
     Private Sub writeLine(ByVal line As String)
-        Dim g As System.Drawing.Graphics = McduTextBox.CreateGraphics()
+        Using g As System.Drawing.Graphics = McduTextBox.CreateGraphics(), lineFont As New Drawing.Font("Consolas", 15), lineBrush As New SolidBrush(Color.White)
 
-        g.DrawString(line, New Drawing.Font("Consolas", 15), New SolidBrush(Color.White), 10, 250, New StringFormat)
+            g.DrawString(line, lineFont, lineBrush, 10, 250, New StringFormat)
+        End Using
 
     End Sub
 
@@ -265,12 +271,19 @@ Partial Public Class frmACARSEditor
 
         currentPageID = page.PageId
 
+        whiteBrush.Dispose()
+        yellowBrush.Dispose()
+        magentaBrush.Dispose()
+        greenBrush.Dispose()
+        cyanBrush.Dispose()
+        f.Dispose()
+        g.Dispose()
     End Sub
 
     Private Sub btnAddVar_Click(sender As Object, e As EventArgs) Handles btnAddVar.Click
         Dim name = InputBox("Variable Name")
         If acarsData.ContainsKey(name) Then
-            MsgBox("VARIABLE ALREADY EXISTS", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            MsgBox("VARIABLE ALREADY EXISTS", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly)
             Return
         End If
         Dim value = InputBox(String.Format("Insert value for variable ({0})", name))
@@ -279,6 +292,7 @@ Partial Public Class frmACARSEditor
     End Sub
 
     Private Sub lstACARSPages_DoubleClick(sender As Object, e As EventArgs) Handles lstACARSPages.DoubleClick
+        If Not acarsPages.ContainsKey(lstACARSPages.Text) Then Return
         writeToACARS(acarsPages(lstACARSPages.Text))
     End Sub
 
