@@ -201,7 +201,7 @@ Partial Class frmATISEditor
         'cboATISEditorGender
         '
         Me.cboATISEditorGender.FormattingEnabled = True
-        Me.cboATISEditorGender.Items.AddRange(New Object() {"3", "2", "1", "0", "-1", "-2", "-3"})
+        Me.cboATISEditorGender.Items.AddRange(New Object() {"Male", "Female"})
         Me.cboATISEditorGender.Location = New System.Drawing.Point(257, 6)
         Me.cboATISEditorGender.Name = "cboATISEditorGender"
         Me.cboATISEditorGender.Size = New System.Drawing.Size(121, 21)
