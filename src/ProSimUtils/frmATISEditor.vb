@@ -160,11 +160,11 @@ Public Class frmATISEditor
             Next
 
 
-            Button3.Enabled = True
+            Me.BeginInvoke(New MethodInvoker(Sub() Button3.Enabled = True))
 
         Catch ex As Exception
             mySYS.log.addlog("downloadWavs: " & ex.ToString, clsLog.Level.FATAL, ID)
-            Button3.Enabled = True
+            Me.BeginInvoke(New MethodInvoker(Sub() Button3.Enabled = True))
 
         End Try
 
