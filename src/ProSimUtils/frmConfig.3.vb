@@ -292,7 +292,7 @@ Partial Public Class frmConfig
                         listDispStr = listDispStr & ")"
                         ProfileSelector.Items.Add(listDispStr)
                     Next
-                    ProfileSelector.SelectedIndex = 0
+                    If ProfileSelector.Items.Count > 0 Then ProfileSelector.SelectedIndex = 0
 
                 Else
                     SettingsInputLabel.Text = "Warning. TOPCAT version " & mySYS.TOPCAT.Info.curVersion & " found! You must have TOPCAT version " & mySYS.TOPCAT.Info.reqVersion & "!"
