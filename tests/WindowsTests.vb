@@ -42,18 +42,14 @@ Public Class WindowsTests
     End Sub
 
     <Fact>
-    Public Sub DatabaseImportOfALineWithAMissingColumnReportsTheErrorAndKeepsTheTable()
-        Dim table = Path.Combine(program.Folder, "database", "airlines.xml")
-        Dim before = File.ReadAllText(table)
+    Public Sub DatabaseImportKeepsAQuotedCommaInItsColumnAndFillsAShortLineWithEmptyColumns()
         Dim csv = Path.Combine(program.Folder, "airlines.csv")
-        File.WriteAllLines(csv, {"90,Test Air,TA,TQ,TQA,TESTAIR,Testland", "91,Short Air,SA"})
+        File.WriteAllLines(csv, {"90,""Test Air, Inc"",TA,TQ,TQA,TESTAIR,Testland", "", "91,Short Air,SA"})
         Import(csv, 1)
-        Answer("ERROR IMPORTING TABLE")
-        Dim log = program.HttpGet("/log")
-        Assert.Contains("System.IndexOutOfRangeException: Index was outside the bounds of the array.", log)
-        Assert.Contains("frmDatabase.btnImport_Click", log)
-        Assert.Equal(before, File.ReadAllText(table))
-        Assert.Contains("<AirlineICAO>TAP</AirlineICAO>", program.HttpGet("/database?command=query&table=airlines&filter=AirlineICAO='TAP'"))
+        Dim query = "/database?command=query&table=airlines&filter=AirlineICAO='TQA'"
+        Assert.True(program.WaitFor(Function() program.HttpGet(query).Contains("<AirlineName>Test Air, Inc</AirlineName>"), 20), program.HttpGet(query))
+        Assert.Contains("<AirlineCallsign>TESTAIR</AirlineCallsign>", program.HttpGet(query))
+        Assert.Contains("<AirlineAlias>SA</AirlineAlias>", program.HttpGet("/database?command=query&table=airlines&filter=AirlineName='Short Air'"))
         Click("Close")
     End Sub
 

@@ -59,12 +59,14 @@ Public Class frmDatabase
 
             'process each line in source file
             For Each c As String In content
+                If String.IsNullOrWhiteSpace(c) Then Continue For
+
                 'create row
                 Dim row_x As XElement
                 row_x = New XElement("row")
 
                 'source file line
-                fln = c.Split(",")
+                fln = SplitCsvLine(c)
 
                 'read each table field
                 For Each f As String In fields
@@ -74,7 +76,7 @@ Public Class frmDatabase
                     'get field source index
                     fi = CType(f.Split(",")(1), Integer)
 
-                    row_x.Add(New XElement(fd, Regex.Replace(fln(fi), "[^\w\d\s,.()\/-]", "")))
+                    row_x.Add(New XElement(fd, Regex.Replace(If(fi < fln.Length, fln(fi), ""), "[^\w\d\s,.()\/-]", "")))
                 Next
 
                 'add row to data
@@ -95,6 +97,21 @@ Public Class frmDatabase
             MsgBox(ex.ToString, MsgBoxStyle.Critical, "ERROR IMPORTING TABLE")
         End Try
     End Sub
+
+    Private Function SplitCsvLine(line As String) As String()
+        Try
+            Using parser As New Microsoft.VisualBasic.FileIO.TextFieldParser(New StringReader(line))
+                parser.SetDelimiters(",")
+                parser.HasFieldsEnclosedInQuotes = True
+                parser.TrimWhiteSpace = False
+                Dim result() As String = parser.ReadFields()
+                If result Is Nothing Then Return New String() {}
+                Return result
+            End Using
+        Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
+            Return line.Split(","c)
+        End Try
+    End Function
 
     Private Sub cboTables_SelectedValueChanged(sender As Object, e As EventArgs) Handles TablesComboBox.SelectedValueChanged
         Dim cfg As New StringBuilder
