@@ -3,7 +3,6 @@ Imports System.Data.OleDb
 Imports System.IO
 Namespace ProSimUtils
 Public Class frmNavdataMOD
-    Private NavDB As OleDbConnection
     Private _Navdatafile As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\Navdata\nd.mdb"
     Private _navdataString As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source="
     Private onlySuffixes As Boolean = False
@@ -42,6 +41,7 @@ Public Class frmNavdataMOD
         Dim match As System.Text.RegularExpressions.Match = Nothing
 
         Dim step1 = 0
+        Dim NavDB As OleDbConnection = Nothing
 
         Try
             NavDB = New OleDbConnection(_navdataString + _Navdatafile)
@@ -91,11 +91,11 @@ Public Class frmNavdataMOD
                 End Select
                 fName = name + " " + suffix + match.Groups(4).Value + " " + match.Groups(2).Value
                 Dim QUERY As String = "UPDATE [Terminals] SET [FullName]=? WHERE [ID]=?"
-                Dim command = New OleDbCommand(QUERY, NavDB)
-                command.Parameters.AddWithValue("@FullName", fName)
-                command.Parameters.AddWithValue("@ID", apID)
-                command.ExecuteNonQuery()
-                command.Dispose()
+                Using command As New OleDbCommand(QUERY, NavDB)
+                    command.Parameters.AddWithValue("@FullName", fName)
+                    command.Parameters.AddWithValue("@ID", apID)
+                    command.ExecuteNonQuery()
+                End Using
             Next
             appDA = Nothing
             appTable = Nothing
@@ -108,6 +108,8 @@ Public Class frmNavdataMOD
             MsgBox("Done!")
         Catch exc As Exception
             MsgBox(exc.ToString())
+        Finally
+            If NavDB IsNot Nothing Then NavDB.Dispose()
         End Try
 
     End Sub
@@ -158,6 +160,7 @@ Public Class frmNavdataMOD
     End Sub
 
     Private Sub FILL_ELEV()
+        Dim NavDB As OleDbConnection = Nothing
         Try
             NavDB = New OleDbConnection(_navdataString + _Navdatafile)
             NavDB.Open()
@@ -170,9 +173,9 @@ Public Class frmNavdataMOD
             End If
 
             Dim QUERY As String = "UPDATE Airports INNER JOIN Runways ON Airports.ID = Runways.AirportID SET Runways.Elevation = [Airports].[Elevation]"
-            Dim command = New OleDbCommand(QUERY, NavDB)
-            command.ExecuteNonQuery()
-            command.Dispose()
+            Using command As New OleDbCommand(QUERY, NavDB)
+                command.ExecuteNonQuery()
+            End Using
             NavDB.Close()
 
             If Me.ProgressBar1.InvokeRequired Then
@@ -183,6 +186,8 @@ Public Class frmNavdataMOD
             MsgBox("Done!")
         Catch exc As Exception
             MsgBox(exc.ToString())
+        Finally
+            If NavDB IsNot Nothing Then NavDB.Dispose()
         End Try
 
     End Sub
