@@ -23,17 +23,18 @@ Public Class frmOverlay
 
     Sub drawText(ByVal drawString As String, ByVal x As Single, ByVal y As Single)
         'Create a new font.
-        Dim drawFont As New Font("Arial", 10)
-        'Create a new brush.
-        Dim drawBrush As New SolidBrush(Color.Yellow)
+        Using drawFont As New Font("Arial", 10)
+            'Create a new brush.
+            Using drawBrush As New SolidBrush(Color.Yellow)
 
-        Dim drawFormat As New StringFormat()
-        Dim formGraphics As Graphics = Me.CreateGraphics()
-        formGraphics.Clear(Color.Black)
-        formGraphics.DrawString(drawString.ToUpper, drawFont, drawBrush, x, y, drawFormat)
-        drawFont.Dispose()
-        drawBrush.Dispose()
-        formGraphics.Dispose()
+                Using drawFormat As New StringFormat()
+                    Using formGraphics As Graphics = Me.CreateGraphics()
+                        formGraphics.Clear(Color.Black)
+                        formGraphics.DrawString(drawString.ToUpper, drawFont, drawBrush, x, y, drawFormat)
+                    End Using
+                End Using
+            End Using
+        End Using
 
     End Sub
 
