@@ -319,15 +319,15 @@ Public Class frmTools
     End Sub
 
     Private Sub Button7_Click_1(sender As Object, e As EventArgs) Handles Button27.Click
-        serviceTest.start()
+        If serviceTest IsNot Nothing Then serviceTest.start()
     End Sub
 
     Private Sub Button8_Click_1(sender As Object, e As EventArgs) Handles Button28.Click
-        serviceTest.stop()
+        If serviceTest IsNot Nothing Then serviceTest.stop()
     End Sub
 
     Private Sub Button9_Click_2(sender As Object, e As EventArgs) Handles Button29.Click
-        serviceTest.dispose()
+        If serviceTest IsNot Nothing Then serviceTest.dispose()
         serviceTest = Nothing
     End Sub
 
@@ -341,7 +341,7 @@ Public Class frmTools
             If str.Contains("Your flight plan was filed and will be retained") Then
                 MsgBox("SUCCESS")
             Else
-                MsgBox(str.Substring(3000))
+                If str.Length >= 3000 Then MsgBox(str.Substring(3000))
                 Dim regErrors As String = Regex.Match(str, "<span class=\Werror\W>([\w\W]+)<\/span>").ToString()
                 MsgBox(regErrors)
                 Dim reg As MatchCollection = Regex.Matches(regErrors, "<li>([\w\s]+)<\/li>")
@@ -523,6 +523,8 @@ Public Class frmTools
             conn.Close()
         Catch ex As Exception
             MsgBox(ex.ToString)
+        Finally
+            If conn IsNot Nothing Then conn.Close()
         End Try
 
     End Sub
