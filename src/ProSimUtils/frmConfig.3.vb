@@ -5,14 +5,14 @@ Partial Public Class frmConfig
     Inherits System.Windows.Forms.Form
 
     ''' <summary>All done, close up shop.</summary>
-    Private Sub OnCancelClicked(sender As System.Object, e As System.EventArgs) Handles FirstButton.Click
+    Private Sub OnCancelClicked(sender As System.Object, e As System.EventArgs) Handles btn_config_Cancel.Click
         Me.Close()
     End Sub
 
     ''' <summary>Save the config options to the XML file and re-load</summary>
-    Private Sub OnSaveClicked(sender As System.Object, e As System.EventArgs) Handles SecondButton.Click
+    Private Sub OnSaveClicked(sender As System.Object, e As System.EventArgs) Handles btn_config_OK.Click
         Try
-            If FontSizeBox.Text.ToLower.Contains("acars-relay.example") And FontSizeBox.Text.ToLower.Contains("send_message.php") Then
+            If txtConfigACARSCustomACARSServer.Text.ToLower.Contains("acars-relay.example") And txtConfigACARSCustomACARSServer.Text.ToLower.Contains("send_message.php") Then
                 MsgBox("Custom address cannot be the same as the default!", MsgBoxStyle.Information)
                 Exit Sub
             End If
@@ -37,12 +37,12 @@ Partial Public Class frmConfig
     Private Function BuildModuleFlags() As String
         Try
             Dim configSaveCheckCode As String = ""
-            configSaveCheckCode = configSaveCheckCode & If(FirstCheckBox.Checked, "1", "0")
-            configSaveCheckCode = configSaveCheckCode & If(SecondCheckBox.Checked, "1", "0")
-            configSaveCheckCode = configSaveCheckCode & If(SeventhCheckBox.Checked, "1", "0")
-            configSaveCheckCode = configSaveCheckCode & If(SixthCheckBox.Checked, "1", "0")
-            configSaveCheckCode = configSaveCheckCode & If(FourthCheckBox.Checked, "1", "0")
-            configSaveCheckCode = configSaveCheckCode & If(EnableLoggingCheck.Checked, "1", "0")
+            configSaveCheckCode = configSaveCheckCode & If(chk_config_enable_hoppie.Checked, "1", "0")
+            configSaveCheckCode = configSaveCheckCode & If(chkConfigIVAOEnabled.Checked, "1", "0")
+            configSaveCheckCode = configSaveCheckCode & If(chkConfigSystemTOPCATEnabled.Checked, "1", "0")
+            configSaveCheckCode = configSaveCheckCode & If(chkConfigVATSIMEnabled.Checked, "1", "0")
+            configSaveCheckCode = configSaveCheckCode & If(chkConfigCPDLCEnabled.Checked, "1", "0")
+            configSaveCheckCode = configSaveCheckCode & If(chkConfigACARSEnableSATCOM1.Checked, "1", "0")
 
 
             Return configSaveCheckCode
@@ -100,23 +100,23 @@ Partial Public Class frmConfig
     Private Sub OnFormLoad(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Try
             'clean up
-            MainTabControl.TabPages.Remove(WbTab)
+            TabConfig.TabPages.Remove(TabConfigWB)
 
             'set tooltips
             With MainToolTip
-                .SetToolTip(FirstCheckBox, "Check to enable Hoppie Module")
-                .SetToolTip(ThirdCheckBox, "Check to enable ACARS server")
-                .SetToolTip(SecondCheckBox, "Check to enable IVAP Module")
-                .SetToolTip(SeventhCheckBox, "Check to enable TOPCAT Module")
-                .SetToolTip(NinthCheckBox, "Sync Prosim doors with FS doors")
+                .SetToolTip(chk_config_enable_hoppie, "Check to enable Hoppie Module")
+                .SetToolTip(chk_config_enable_acars_server, "Check to enable ACARS server")
+                .SetToolTip(chkConfigIVAOEnabled, "Check to enable IVAP Module")
+                .SetToolTip(chkConfigSystemTOPCATEnabled, "Check to enable TOPCAT Module")
+                .SetToolTip(chk_config_prosim_sync_doors, "Sync Prosim doors with FS doors")
             End With
 
             'load logging levels
-            SecondComboBox.DataSource = mySYS.config.configurationElements("General.LogLevel").valueList
+            cbo_config_main_loglevel.DataSource = mySYS.config.configurationElements("General.LogLevel").valueList
 
             'load IP listener options
             mySYS.WWWServer.myIPs.Add("127.0.0.1")
-            ComboBox31.DataSource = mySYS.WWWServer.myIPs
+            cboConfigServerIPAddress.DataSource = mySYS.WWWServer.myIPs
 
             'setup some of the drop down and check boxes... 
             PopulateNetworkLists()
@@ -126,52 +126,52 @@ Partial Public Class frmConfig
 
             'populate data communications medium
             For Each comMedium As String In mySYS.config.ACARS.dataComList
-                ScaleSelector.Items.Add(comMedium)
+                cboConfigACARSDefaultCom.Items.Add(comMedium)
             Next
 
             'enable PHP URL
             If mySYS.config.hx("ACARS.SendToCustomServer") Then
-                FontSizeBox.Enabled = True
+                txtConfigACARSCustomACARSServer.Enabled = True
             Else
-                FontSizeBox.Enabled = False
+                txtConfigACARSCustomACARSServer.Enabled = False
             End If
 
             'disable/remove HOPPIE tab
             If Not mySYS.config.hx("General.HOPPIEEnabled") Then
-                MainTabControl.TabPages.Remove(FourthTabPage)
+                TabConfig.TabPages.Remove(TabConfigHoppie)
             End If
 
             'disable IVAP Airport selection tickboxes if IVAP not selected
-            If EleventhCheckBox.Checked = False Then
-                TwelfthCheckBox.Checked = False
-                TwelfthCheckBox.Enabled = False
+            If chkConfigHoppieAcceptPosReq.Checked = False Then
+                chkConfigHoppiePosReqAutoResp.Checked = False
+                chkConfigHoppiePosReqAutoResp.Enabled = False
             End If
 
             'disable/remove IVAO tab
             If Not mySYS.config.hx("General.IVAOEnabled") Then
-                MainTabControl.TabPages.Remove(ThirdTabPage)
+                TabConfig.TabPages.Remove(TabConfigIVAP)
             End If
 
             'enable IVAP TAB
             If mySYS.config.hx("IVAO.IVAPEnabled") Then
-                ThirdTabPage.Enabled = True
+                TabConfigIVAP.Enabled = True
             Else
-                ThirdTabPage.Enabled = False
+                TabConfigIVAP.Enabled = False
             End If
 
             'disable/remove VATSIM tab
             If Not mySYS.config.hx("General.VATSIMEnabled") Then
-                MainTabControl.TabPages.Remove(ViewTab)
+                TabConfig.TabPages.Remove(tabConfigVATSIM)
             End If
 
             'enable TOPCAT
-            ZoomLevelSelector.Visible = ShowLegendCheck.Checked
+            cboConfigVatsimClientName.Visible = chkConfigVatsimClientEnabled.Checked
 
             'disable/remove TOPCAT and PFPX tab
-            MainTabControl.TabPages.Remove(SixthTabPage)
+            TabConfig.TabPages.Remove(TabConfigACARSserver)
 
             If Not mySYS.config.hx("General.TOPCATEnabled") Then
-                MainTabControl.TabPages.Remove(SeventhTabPage)
+                TabConfig.TabPages.Remove(tabConfigTOPCAT)
             End If
 
             If mySYS.config.hx("General.TOPCATEnabled") Then
@@ -180,45 +180,45 @@ Partial Public Class frmConfig
                 Dim curTPath As String = mySYS.TOPCAT.Info.path
 
                 'set topcat path textbox
-                SettingsInput.Text = curTPath
+                txtConfigTOPCATPath.Text = curTPath
 
                 'check topcat ver
                 CheckTopcatVersion(curTPath)
 
                 'set unit
-                ThemeSelector.Text = mySYS.config.hx("TOPCAT.WeightUnits")
+                cboConfigTOPCATWeightUnits.Text = mySYS.config.hx("TOPCAT.WeightUnits")
 
                 'lb File Format == \n*type*
                 If mySYS.config.hx("TOPCAT.AircraftID") <> -1 Then
                     Dim sType As String = vbLf & mySYS.config.hx("TOPCAT.AircraftID")
-                    Dim idxType As Integer = ProfileSelector.FindString(sType)
-                    ProfileSelector.SelectedIndex = idxType
+                    Dim idxType As Integer = cboConfigTOPCATAircraftType.FindString(sType)
+                    cboConfigTOPCATAircraftType.SelectedIndex = idxType
 
                 End If
             End If
 
             If Not mySYS.config.hx("General.PFPXEnabled") Then
-                MainTabControl.TabPages.Remove(TabPage54)
+                TabConfig.TabPages.Remove(tabConfigPFPX)
             End If
 
             If Not mySYS.config.hx("General.VAEnabled") Then
-                MainTabControl.TabPages.Remove(FifthTabPage)
+                TabConfig.TabPages.Remove(tabConfigVA)
             End If
 
 
             If Not mySYS.config.hx("General.CPDLCEnabled") Then
-                MainTabControl.TabPages.Remove(CpdlcTab)
+                TabConfig.TabPages.Remove(tabConfigCPDLC)
             End If
 
             'get config data for each tab
             Dim tbPage As TabPage
-            For Each tbPage In MainTabControl.TabPages
+            For Each tbPage In TabConfig.TabPages
                 LoadControlValues(tbPage.Tag, tbPage)
             Next tbPage
 
             'set the aircraft type... this is a bit of a faff. cbo works index from '0'... 0 doesn't exist in ACFT.XML file 
             'and so we have to work from a negative, we'll force it to '-1' if -1 or ""
-            ProfileSelector.SelectedIndex = If(SecondTextBox.Text = "", -1, SecondTextBox.Text)
+            cboConfigTOPCATAircraftType.SelectedIndex = If(TextBox2.Text = "", -1, TextBox2.Text)
 
             'set last save code
             _loadedModuleState = BuildModuleFlags()
@@ -237,30 +237,30 @@ Partial Public Class frmConfig
         Dim sDummy As String
         For cnt As Integer = 0 To Printing.PrinterSettings.InstalledPrinters.Count - 1
             sDummy = Printing.PrinterSettings.InstalledPrinters.Item(cnt)
-            ComboBox38.Items.Add(sDummy)
+            cboConfigACARSPrinter.Items.Add(sDummy)
         Next cnt
 
     End Sub
 
-    Private Sub OnCpdlcCheckedChanged(sender As Object, e As EventArgs) Handles FirstCheckBox.CheckedChanged
-        If FirstCheckBox.Checked Then
-            SixthGroupBox.Enabled = True
+    Private Sub chk_config_enable_hoppie_CheckedChanged(sender As Object, e As EventArgs) Handles chk_config_enable_hoppie.CheckedChanged
+        If chk_config_enable_hoppie.Checked Then
+            config_hoppie.Enabled = True
         Else
-            SixthGroupBox.Enabled = False
+            config_hoppie.Enabled = False
         End If
     End Sub
 
-    Private Sub OnDependentCheckedChanged(sender As Object, e As EventArgs) Handles EleventhCheckBox.CheckedChanged
-        If EleventhCheckBox.Checked = False Then
-            TwelfthCheckBox.Checked = False
+    Private Sub chkConfigHoppieAcceptPosReq_CheckedChanged(sender As Object, e As EventArgs) Handles chkConfigHoppieAcceptPosReq.CheckedChanged
+        If chkConfigHoppieAcceptPosReq.Checked = False Then
+            chkConfigHoppiePosReqAutoResp.Checked = False
         End If
-        TwelfthCheckBox.Enabled = EleventhCheckBox.Checked
+        chkConfigHoppiePosReqAutoResp.Enabled = chkConfigHoppieAcceptPosReq.Checked
     End Sub
 
 
-    ''' <summary>Open a dialog box for the user to select the location of the TOPCAT file</summary>
-    Private Sub OnBrowseClicked(sender As Object, e As EventArgs) Handles ThirdButton.Click
-        If FolderBrowser.ShowDialog = Windows.Forms.DialogResult.OK Then FirstTextBox2.Text = FolderBrowser.SelectedPath
+    ''' <summary>Open a dialog box for the user to select the ProSim737 folder</summary>
+    Private Sub btn_config_prosimFolder_Click(sender As Object, e As EventArgs) Handles btn_config_prosimFolder.Click
+        If FolderBrowserDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then txt_config_prosimFolder.Text = FolderBrowserDialog1.SelectedPath
     End Sub
 
     ''' <summary>Check which TOPCAT version is installed and warn if it's not the correct version</summary>
@@ -276,12 +276,12 @@ Partial Public Class frmConfig
 
                 'notify user
                 If mySYS.TOPCAT.Info.validVersion Then
-                    SettingsInputLabel.Text = "TOPCAT Version " & mySYS.TOPCAT.Info.curVersion & " found!"
-                    SettingsInputLabel.BackColor = Color.Green
-                    SettingsInputLabel.ForeColor = Color.White
+                    lblConfigTOPCATStatus.Text = "TOPCAT Version " & mySYS.TOPCAT.Info.curVersion & " found!"
+                    lblConfigTOPCATStatus.BackColor = Color.Green
+                    lblConfigTOPCATStatus.ForeColor = Color.White
 
                     'enable gross weights
-                    GroupBox12.Enabled = True
+                    grpConfigTOPCATOptions.Enabled = True
 
                     Dim listDispStr As String = ""
                     For Each aircraftLB As String In mySYS.TOPCAT.GetAircraftList
@@ -290,27 +290,27 @@ Partial Public Class frmConfig
                         listDispStr = listDispStr & " (" & aircraftLB.Split(vbTab)(2)
                         listDispStr = listDispStr & " " & aircraftLB.Split(vbTab)(3)
                         listDispStr = listDispStr & ")"
-                        ProfileSelector.Items.Add(listDispStr)
+                        cboConfigTOPCATAircraftType.Items.Add(listDispStr)
                     Next
-                    If ProfileSelector.Items.Count > 0 Then ProfileSelector.SelectedIndex = 0
+                    If cboConfigTOPCATAircraftType.Items.Count > 0 Then cboConfigTOPCATAircraftType.SelectedIndex = 0
 
                 Else
-                    SettingsInputLabel.Text = "Warning. TOPCAT version " & mySYS.TOPCAT.Info.curVersion & " found! You must have TOPCAT version " & mySYS.TOPCAT.Info.reqVersion & "!"
-                    SettingsInputLabel.BackColor = Color.Yellow
-                    SettingsInputLabel.ForeColor = Color.Black
+                    lblConfigTOPCATStatus.Text = "Warning. TOPCAT version " & mySYS.TOPCAT.Info.curVersion & " found! You must have TOPCAT version " & mySYS.TOPCAT.Info.reqVersion & "!"
+                    lblConfigTOPCATStatus.BackColor = Color.Yellow
+                    lblConfigTOPCATStatus.ForeColor = Color.Black
 
                     'disable gross weights
-                    GroupBox12.Enabled = False
+                    grpConfigTOPCATOptions.Enabled = False
 
                 End If
 
             Else
-                SettingsInputLabel.Text = "TOPCAT.EXE not found"
-                SettingsInputLabel.BackColor = Color.Red
-                SettingsInputLabel.ForeColor = Color.White
+                lblConfigTOPCATStatus.Text = "TOPCAT.EXE not found"
+                lblConfigTOPCATStatus.BackColor = Color.Red
+                lblConfigTOPCATStatus.ForeColor = Color.White
 
                 'disable gross weights
-                GroupBox12.Enabled = False
+                grpConfigTOPCATOptions.Enabled = False
 
             End If
 
@@ -319,59 +319,59 @@ Partial Public Class frmConfig
         End Try
     End Sub
 
-    Private Sub OnCustomServerCheckedChanged(sender As Object, e As EventArgs) Handles ZoomToFitCheck.CheckedChanged
-        If ZoomToFitCheck.Checked = True Then
-            FontSizeBox.Enabled = True
+    Private Sub OnCustomServerCheckedChanged(sender As Object, e As EventArgs) Handles chkConfigACARSCustomServerEnabled.CheckedChanged
+        If chkConfigACARSCustomServerEnabled.Checked = True Then
+            txtConfigACARSCustomACARSServer.Enabled = True
         Else
-            FontSizeBox.Enabled = False
+            txtConfigACARSCustomACARSServer.Enabled = False
         End If
     End Sub
 
-    Private Sub OnSyncVisibilityChanged(sender As Object, e As EventArgs) Handles ShowLegendCheck.CheckedChanged
-        ZoomLevelSelector.Visible = ShowLegendCheck.Checked
+    Private Sub chkConfigVatsimClientEnabled_CheckedChanged(sender As Object, e As EventArgs) Handles chkConfigVatsimClientEnabled.CheckedChanged
+        cboConfigVatsimClientName.Visible = chkConfigVatsimClientEnabled.Checked
 
-        ShowGridCheck.Checked = Not ShowLegendCheck.Checked
+        chkConfigVATSIMvPilotPlugin.Checked = Not chkConfigVatsimClientEnabled.Checked
     End Sub
 
-    Private Sub OnTopcatBrowseClicked(sender As Object, e As EventArgs) Handles Button61.Click
-        If FolderBrowser.ShowDialog = Windows.Forms.DialogResult.OK Then TextBox63.Text = FolderBrowser.SelectedPath
+    Private Sub btnConfigPFPXDataFolderBrowse_Click(sender As Object, e As EventArgs) Handles btnConfigPFPXDataFolderBrowse.Click
+        If FolderBrowserDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then txtConfigPFPXDataFolder.Text = FolderBrowserDialog1.SelectedPath
     End Sub
 
-    Private Sub cbo_ACARS_Weather_Client_Source_Click(sender As Object, e As EventArgs) Handles LanguageSelector.SelectedIndexChanged
+    Private Sub cbo_ACARS_Weather_Client_Source_Click(sender As Object, e As EventArgs) Handles cboConfigACARSWeatherSource.SelectedIndexChanged
         UpdateSourceOptions()
     End Sub
 
     Private Sub UpdateSourceOptions()
         Dim activeSystem As String
-        activeSystem = LanguageSelector.Text.ToLower
+        activeSystem = cboConfigACARSWeatherSource.Text.ToLower
         If activeSystem = "online" Then
-            ThemeColorBox.Enabled = True
-            LanguageCodeBox.Enabled = True
-            ThemeNameBox.Enabled = False
+            txtConfigACARSTAFSource.Enabled = True
+            txtConfigACARSMETARSource.Enabled = True
+            txtConfigACARSWeatherProgramFolder.Enabled = False
 
-            ThemeLabel.Text = "Program Folder"
+            lblConfigDLMProgramFolder.Text = "Program Folder"
 
-            MainToolTip.SetToolTip(ThemeLabel, "")
-            MainToolTip.SetToolTip(ThemeNameBox, "")
+            MainToolTip.SetToolTip(lblConfigDLMProgramFolder, "")
+            MainToolTip.SetToolTip(txtConfigACARSWeatherProgramFolder, "")
 
         ElseIf activeSystem = "activesky" Then
-            ThemeColorBox.Enabled = False
-            LanguageCodeBox.Enabled = False
-            ThemeNameBox.Enabled = True
+            txtConfigACARSTAFSource.Enabled = False
+            txtConfigACARSMETARSource.Enabled = False
+            txtConfigACARSWeatherProgramFolder.Enabled = True
 
-            ThemeLabel.Text = "Active Sky folder"
+            lblConfigDLMProgramFolder.Text = "Active Sky folder"
 
-            MainToolTip.SetToolTip(ThemeLabel, "Set the location for the file: current_wx_snapshot.txt")
-            MainToolTip.SetToolTip(ThemeNameBox, "Set the location for the file: current_wx_snapshot.txt")
+            MainToolTip.SetToolTip(lblConfigDLMProgramFolder, "Set the location for the file: current_wx_snapshot.txt")
+            MainToolTip.SetToolTip(txtConfigACARSWeatherProgramFolder, "Set the location for the file: current_wx_snapshot.txt")
         Else
-            ThemeColorBox.Enabled = False
-            LanguageCodeBox.Enabled = False
-            ThemeNameBox.Enabled = False
+            txtConfigACARSTAFSource.Enabled = False
+            txtConfigACARSMETARSource.Enabled = False
+            txtConfigACARSWeatherProgramFolder.Enabled = False
 
-            ThemeLabel.Text = "Program Folder"
+            lblConfigDLMProgramFolder.Text = "Program Folder"
 
-            MainToolTip.SetToolTip(ThemeLabel, "")
-            MainToolTip.SetToolTip(ThemeNameBox, "")
+            MainToolTip.SetToolTip(lblConfigDLMProgramFolder, "")
+            MainToolTip.SetToolTip(txtConfigACARSWeatherProgramFolder, "")
 
         End If
     End Sub

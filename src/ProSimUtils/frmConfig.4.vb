@@ -9,7 +9,7 @@ Partial Public Class frmConfig
 
     'INITIALIZE COMBOS WITH ACCEPTED VALUES
     Private Sub PopulateNetworkLists()
-        LanguageSelector.Items.Clear()
+        cboConfigACARSWeatherSource.Items.Clear()
 
         'SET AVAILABLE STATUS COMBOS WITH OPTIONS BASED ON SYSTEM CONFIGURATION IN .INI FILE
         Dim atcs As ArrayList
@@ -21,7 +21,7 @@ Partial Public Class frmConfig
         atcs.Add("ActiveSky")
         If mySYS.config.hx("General.IVAOEnabled") Then atcs.Add("IVAO")
         If mySYS.config.hx("General.VATSIMEnabled") Then atcs.Add("VATSIM")
-        LanguageSelector.DataSource = atcs
+        cboConfigACARSWeatherSource.DataSource = atcs
 
         'ACARS MODULE USERS
         acars2 = New ArrayList
@@ -29,18 +29,18 @@ Partial Public Class frmConfig
         If mySYS.config.hx("General.IVAOEnabled") Then acars2.Add("IVAO")
         If mySYS.config.hx("General.VATSIMEnabled") Then acars2.Add("VATSIM")
         If mySYS.config.hx("General.PFPXEnabled") Then acars2.Add("PFPX")
-        FontSelector.DataSource = acars2
+        cboConfigACARSSourceRTEFPL.DataSource = acars2
 
         atcs2 = New ArrayList
         If mySYS.config.hx("General.HOPPIEEnabled") Then atcs2.Add("HOPPIE")
         If mySYS.config.hx("General.PFPXEnabled") Then atcs2.Add("PFPX")
-        ComboBox03.DataSource = atcs2
+        cboConfigACARSSourceWB.DataSource = atcs2
 
         'cboWarningsMessageTarget
         msgcons2 = New ArrayList
         If mySYS.config.hx("General.HOPPIEEnabled") Then msgcons2.Add("HOPPIE")
         If mySYS.config.hx("General.TOPCATEnabled") Then msgcons2.Add("TOPCAT")
-        ComboBox01.DataSource = msgcons2
+        cboConfigACARSSourceTODCLDC.DataSource = msgcons2
 
         msgcons = New ArrayList
         'Initialize METAR Source combo
@@ -55,26 +55,26 @@ Partial Public Class frmConfig
         If mySYS.config.hx("General.HOPPIEEnabled") Then pll.Add("HOPPIE")
         If mySYS.config.hx("General.VATSIMEnabled") Then pll.Add("VATSIM")
         If mySYS.config.hx("General.IVAOEnabled") Then pll.Add("IVAO")
-        AcarsSourceCld.DataSource = pll
+        cboConfigACARSSourceCLD.DataSource = pll
 
         Dim acarsll As ArrayList
         acarsll = New ArrayList
         If mySYS.config.hx("General.HOPPIEEnabled") Then acarsll.Add("HOPPIE")
         If mySYS.config.hx("IVAO.IVAPEnabled") Then acarsll.Add("IVAO")
         If mySYS.config.hx("VATSIM.ClientEnabled") Then acarsll.Add("VATSIM")
-        CpdlcSourceCombo.DataSource = acarsll
+        cboConfigACARSSourcesCPDLC.DataSource = acarsll
     End Sub
 
-    Private Sub OnEnabledCheckChanged(sender As Object, e As EventArgs) Handles HighlightSelectionCheck.CheckedChanged
-        txtConfigIVAPMTL.Enabled = HighlightSelectionCheck.Checked
+    Private Sub chkConfigIVAOIVAPEnabled_CheckedChanged(sender As Object, e As EventArgs) Handles chkConfigIVAOIVAPEnabled.CheckedChanged
+        txtConfigIVAPMTL.Enabled = chkConfigIVAOIVAPEnabled.Checked
     End Sub
 
-    Private Sub OnDependentCheckChanged(sender As Object, e As EventArgs) Handles FourthCheckBox.CheckedChanged
-        CpdlcSourceCombo.Enabled = FourthCheckBox.Checked
-        CpdlcStyleCombo.Enabled = FourthCheckBox.Checked
+    Private Sub chkConfigCPDLCEnabled_CheckedChanged(sender As Object, e As EventArgs) Handles chkConfigCPDLCEnabled.CheckedChanged
+        cboConfigACARSSourcesCPDLC.Enabled = chkConfigCPDLCEnabled.Checked
+        cboConfigSystemCPDLCStyle.Enabled = chkConfigCPDLCEnabled.Checked
     End Sub
 
-    Private Sub btnChangeACARSFont_Click(sender As Object, e As EventArgs) Handles Button45.Click
+    Private Sub btnChangeACARSFont_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim style As System.Drawing.FontStyle
         Try
             Select Case mySYS.config.hx("ACARS.FontStyle")
@@ -90,13 +90,13 @@ Partial Public Class frmConfig
                     style = FontStyle.Regular
             End Select
 
-            FontDialog44.Font = New System.Drawing.Font(mySYS.config.hx("ACARS.FontName").ToString(), Convert.ToSingle(mySYS.config.hx("ACARS.FontSize")), style)
-            FontDialog44.ShowEffects = False
-            FontDialog44.AllowScriptChange = False
-            If (FontDialog44.ShowDialog() <> Windows.Forms.DialogResult.Cancel) Then
-                TextBox46.Text = FontDialog44.Font.Name
-                TextBox35.Text = FontDialog44.Font.Size
-                TextBox47.Text = FontDialog44.Font.Style
+            FontDialog1.Font = New System.Drawing.Font(mySYS.config.hx("ACARS.FontName").ToString(), Convert.ToSingle(mySYS.config.hx("ACARS.FontSize")), style)
+            FontDialog1.ShowEffects = False
+            FontDialog1.AllowScriptChange = False
+            If (FontDialog1.ShowDialog() <> Windows.Forms.DialogResult.Cancel) Then
+                txtConfigACARSPrinterFontName.Text = FontDialog1.Font.Name
+                txtConfigACARSPrinterFontSize.Text = FontDialog1.Font.Size
+                txtConfigACARSPrinterFontStyle.Text = FontDialog1.Font.Style
             End If
 
         Catch ex As Exception
@@ -105,16 +105,16 @@ Partial Public Class frmConfig
         End Try
     End Sub
 
-    Private Sub OnSectionCheckChanged(sender As Object, e As EventArgs) Handles CheckBox42.CheckedChanged
+    Private Sub chkConfigACARSPrinterEnabled_CheckedChanged(sender As Object, e As EventArgs) Handles chkConfigACARSPrinterEnabled.CheckedChanged
         UpdateSectionState()
     End Sub
 
     Private Sub UpdateSectionState()
-        Dim enabled As Boolean = CheckBox42.Checked
-        ComboBox38.Visible = enabled
-        GroupBox37.Enabled = enabled
-        GroupBox33.Enabled = enabled
-        GroupBox48.Enabled = enabled
+        Dim enabled As Boolean = chkConfigACARSPrinterEnabled.Checked
+        cboConfigACARSPrinter.Visible = enabled
+        grpConfigPrinterDevice.Enabled = enabled
+        grpConfigPrinterFont.Enabled = enabled
+        grpConfigPrinterMargins.Enabled = enabled
     End Sub
 
     Private Sub SaveAndReloadConfig()
@@ -130,15 +130,15 @@ Partial Public Class frmConfig
 
     ''' <summary>The tab control whose pages hold the tagged config controls</summary>
     Public Function GetMainTabControl() As TabControl
-        Return MainTabControl
+        Return TabConfig
     End Function
 
-    Private Sub OnSelectedIndexChanged(sender As Object, e As EventArgs) Handles ProfileSelector.SelectedIndexChanged
-        SecondTextBox.Text = ProfileSelector.SelectedIndex
+    Private Sub cboConfigTOPCATAircraftType_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboConfigTOPCATAircraftType.SelectedIndexChanged
+        TextBox2.Text = cboConfigTOPCATAircraftType.SelectedIndex
     End Sub
 
-    Private Sub OnMirrorCheckChanged(sender As Object, e As EventArgs) Handles ShowGridCheck.CheckedChanged
-        ShowLegendCheck.Checked = Not ShowGridCheck.Checked
+    Private Sub chkConfigVATSIMvPilotPlugin_CheckedChanged(sender As Object, e As EventArgs) Handles chkConfigVATSIMvPilotPlugin.CheckedChanged
+        chkConfigVatsimClientEnabled.Checked = Not chkConfigVATSIMvPilotPlugin.Checked
     End Sub
 
 End Class
