@@ -5,33 +5,33 @@ Imports System.Xml
 
 Namespace ProSimUtils
     Public Class clsVirtualAirline
-        Private zr As String = "VIRTUALAIRLINE"
+        Private _module As String = "VIRTUALAIRLINE"
 
-        Private zs As String 'pilot ID
+        Private pilotID As String
         ''' <summary>
         ''' VA Web service path
         ''' </summary>
         ''' <remarks></remarks>
-        Private zt As String
+        Private servicePath As String
         ''' <summary>
         ''' Flight data service path
         ''' </summary>
         ''' <remarks></remarks>
-        Private zu As String
+        Private flightServicePath As String
 
         Public Sub New()
-            zs = ""
-            zt = ""
-            zu = ""
+            pilotID = ""
+            servicePath = ""
+            flightServicePath = ""
 
             If CBool(mySYS.config.hx("General.VAEnabled")) Then
-                mySYS.log.addlog("Loading Virtual Airline module...", clsLog.Level.INFO, zr)
+                mySYS.log.addlog("Loading Virtual Airline module...", clsLog.Level.INFO, _module)
 
-                zs = CStr(mySYS.config.hx("VA.PilotID"))
-                zt = CStr(mySYS.config.hx("VA.GetMyServicePath"))
-                zu = CStr(mySYS.config.hx("VA.GetFlightPath"))
+                pilotID = CStr(mySYS.config.hx("VA.PilotID"))
+                servicePath = CStr(mySYS.config.hx("VA.GetMyServicePath"))
+                flightServicePath = CStr(mySYS.config.hx("VA.GetFlightPath"))
 
-                zt = zt.Replace("{pilotid}", zs)
+                servicePath = servicePath.Replace("{pilotid}", pilotID)
 
             Else
                 'VAs not enabled
@@ -71,13 +71,13 @@ Namespace ProSimUtils
 
             Try
 
-                If zu.Trim.Length < 8 Then
-                    mySYS.log.addlog("Invalid VA Flight address: " & zu, clsLog.Level.ERROR, zr)
+                If flightServicePath.Trim.Length < 8 Then
+                    mySYS.log.addlog("Invalid VA Flight address: " & flightServicePath, clsLog.Level.ERROR, _module)
                     Return False
                 End If
 
                 'replace (XXX) in flight request URI with flight No
-                Dim flightPath As String = zu
+                Dim flightPath As String = flightServicePath
                 flightPath = Regex.Replace(flightPath, "{flightno}", params(0))
                 flightPath = Regex.Replace(flightPath, "{departure}", params(1))
                 flightPath = Regex.Replace(flightPath, "{arrival}", params(2))
@@ -91,7 +91,7 @@ Namespace ProSimUtils
 
                 'test if result is true
                 If xmldoc.Element("Result").Value = "True" Then
-                    mySYS.log.addlog("Flight found. loading...", clsLog.Level.DEBUG, zr)
+                    mySYS.log.addlog("Flight found. loading...", clsLog.Level.DEBUG, _module)
 
                     'get first flight record
                     Dim flight As System.Xml.Linq.XElement = System.Xml.Linq.XElement.Parse(xmldoc.Element("Flight").ToString)
@@ -112,7 +112,7 @@ Namespace ProSimUtils
                 End If
 
             Catch ex As Exception
-                mySYS.log.addlog("VA getFlight error: " & ex.ToString, clsLog.Level.FATAL, zr)
+                mySYS.log.addlog("VA getFlight error: " & ex.ToString, clsLog.Level.FATAL, _module)
                 Return False
             End Try
         End Function
@@ -142,25 +142,25 @@ Namespace ProSimUtils
 
                     Select Case mySYS.prosim.validateRoute()
                         Case 0
-                            mySYS.log.addlog("Route OK", clsLog.Level.VERB, zr)
+                            mySYS.log.addlog("Route OK", clsLog.Level.VERB, _module)
                             'route no error code
                             Return "0" & route
                         Case 1
-                            mySYS.log.addlog("Invalid waypoints found. Reloading just Origin and Destination", clsLog.Level.WARN, zr)
+                            mySYS.log.addlog("Invalid waypoints found. Reloading just Origin and Destination", clsLog.Level.WARN, _module)
                             'find origin/destination only route
                             Return getRoute(FlightID, True)
                         Case 2
-                            mySYS.log.addlog("Route not found", clsLog.Level.WARN, zr)
+                            mySYS.log.addlog("Route not found", clsLog.Level.WARN, _module)
                             Return "2ROUTE NOT FOUND"
                     End Select
 
                 End If
 
-                mySYS.log.addlog("OPERATIONS SERVER ERROR", clsLog.Level.ERROR, zr)
+                mySYS.log.addlog("OPERATIONS SERVER ERROR", clsLog.Level.ERROR, _module)
                 Return "OPERATIONS SERVER ERROR"
 
             Catch ex As Exception
-                mySYS.log.addlog("GetRoute: " & ex.ToString, clsLog.Level.FATAL, zr)
+                mySYS.log.addlog("GetRoute: " & ex.ToString, clsLog.Level.FATAL, _module)
                 Return ""
             End Try
         End Function
@@ -169,12 +169,12 @@ Namespace ProSimUtils
             'get response from a webservice (if available). if not, use local file
             Try
 
-                If zt.Trim = "" Then
-                    mySYS.log.addlog("Empty VA address", clsLog.Level.ERROR, zr)
+                If servicePath.Trim = "" Then
+                    mySYS.log.addlog("Empty VA address", clsLog.Level.ERROR, _module)
                     Return False
                 End If
 
-                mySYS.log.addlog("Looking for flight... ", clsLog.Level.DEBUG, zr)
+                mySYS.log.addlog("Looking for flight... ", clsLog.Level.DEBUG, _module)
 
                 Dim tmpD As String = "" 'destination
 
@@ -182,7 +182,7 @@ Namespace ProSimUtils
 
                 Dim settings As New XmlReaderSettings
                 settings.DtdProcessing = DtdProcessing.Ignore
-                Using reader As XmlReader = XmlReader.Create(zt, settings)
+                Using reader As XmlReader = XmlReader.Create(servicePath, settings)
                     Doc.Load(reader)
                 End Using
 
@@ -190,7 +190,7 @@ Namespace ProSimUtils
 
                 'test if result is true
                 If fx.SelectSingleNode("Result").InnerText = "True" Then
-                    mySYS.log.addlog("Flight found: " & vbNewLine & fx.InnerXml, clsLog.Level.DEBUG, zr)
+                    mySYS.log.addlog("Flight found: " & vbNewLine & fx.InnerXml, clsLog.Level.DEBUG, _module)
 
                     'add dummy times
                     currentFlight.STD = Now.ToString("HHmm")
@@ -203,24 +203,24 @@ Namespace ProSimUtils
                     Return True
                 End If
 
-                mySYS.log.addlog("No flight found for pilot " & mySYS.config.hx("VA.PilotID"), clsLog.Level.WARN, zr)
+                mySYS.log.addlog("No flight found for pilot " & mySYS.config.hx("VA.PilotID"), clsLog.Level.WARN, _module)
                 Return False
 
             Catch ex1 As System.IO.FileNotFoundException
-                mySYS.log.addlog("GetService->File not found: " & zt, clsLog.Level.ERROR, zr)
+                mySYS.log.addlog("GetService->File not found: " & servicePath, clsLog.Level.ERROR, _module)
                 Return False
             Catch ex2 As Net.WebException
 
                 Select Case ex2.Status
                     Case Net.WebExceptionStatus.NameResolutionFailure
-                        mySYS.log.addlog("GetService->The remote name could not be resolved: " & zt, clsLog.Level.ERROR, zr)
+                        mySYS.log.addlog("GetService->The remote name could not be resolved: " & servicePath, clsLog.Level.ERROR, _module)
                     Case Else
-                        mySYS.log.addlog("GetService: " & vbNewLine & ex2.ToString(), clsLog.Level.ERROR, zr)
+                        mySYS.log.addlog("GetService: " & vbNewLine & ex2.ToString(), clsLog.Level.ERROR, _module)
                 End Select
                 Return False
 
             Catch ex As Exception
-                mySYS.log.addlog("VA getService error: " & vbNewLine & ex.ToString(), clsLog.Level.FATAL, zr)
+                mySYS.log.addlog("VA getService error: " & vbNewLine & ex.ToString(), clsLog.Level.FATAL, _module)
                 Return False
             End Try
         End Function
