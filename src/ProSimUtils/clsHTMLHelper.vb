@@ -10,19 +10,19 @@ Public Class clsHTMLHelper
     Public header As New clsHeader
 
     Public Class clsHeader
-        Dim h As String = ""
-        Dim hhh As String = ""
+        Dim titleTag As String = ""
+        Dim head As String = ""
 
         Public Sub setTitle(title As String)
-            h = "<title>" + title + "</title>"
+            titleTag = "<title>" + title + "</title>"
         End Sub
 
         Public Function getHeader() As String
-            hhh = "<head>" + vbNewLine
-            hhh += h + vbNewLine
-            hhh += "</head>" + vbNewLine
+            head = "<head>" + vbNewLine
+            head += titleTag + vbNewLine
+            head += "</head>" + vbNewLine
 
-            Return hhh
+            Return head
         End Function
     End Class
 
