@@ -1910,7 +1910,7 @@ Partial Public Class clsACARS
                         GoTo returnResult
                     Case "aoc.preflight.init.auto"
 
-                        Dim bulkass As String = HttpUtility.ParseQueryString(request.Query).Get("ref")
+                        Dim refAirport As String = HttpUtility.ParseQueryString(request.Query).Get("ref")
                         Dim aocINIT As String = ""
 
                         Global.Acars.AcarsUtils.ApplyComDelay(aocINIT)
@@ -1918,7 +1918,7 @@ Partial Public Class clsACARS
                         Select Case mySYS.config.hx("ACARS.SourceAOCINIT").ToLower
                             Case "pfpx"
 
-                                If mySYS.PFPX.getService(currentFlight, bulkass, Nothing) Then
+                                If mySYS.PFPX.getService(currentFlight, refAirport, Nothing) Then
                                     aocINIT = currentFlight.output()
                                 End If
 
