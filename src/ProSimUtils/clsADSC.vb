@@ -5,7 +5,7 @@ Imports System.Threading
 Namespace ProSimUtils
 Public Class clsADSC
 
-    Private fp As String = "ADS-C"
+    Private _module As String = "ADS-C"
 
     Private _lastMessage As String = ""
     Private _station As String = Nothing
@@ -21,7 +21,7 @@ Public Class clsADSC
 
     Public Sub New()
 
-        log.addlog("Loading ADS-C Module...", clsLog.Level.INFO, fp)
+        log.addlog("Loading ADS-C Module...", clsLog.Level.INFO, _module)
 
     End Sub
 
@@ -29,7 +29,7 @@ Public Class clsADSC
 
     Public Sub start()
 
-        log.addlog("Starting ADS-C Service...", clsLog.Level.INFO, fp)
+        log.addlog("Starting ADS-C Service...", clsLog.Level.INFO, _module)
 
         serviceTimer = New System.Timers.Timer
         serviceTimer.Interval = 1000
@@ -49,7 +49,7 @@ Public Class clsADSC
         Try
 
             If Me.serviceTimer.Enabled = False Then
-                log.addlog(String.Format("ADSC Service not running!", source), clsLog.Level.WARN, fp)
+                log.addlog(String.Format("ADSC Service not running!", source), clsLog.Level.WARN, _module)
                 Return False
             End If
 
@@ -67,14 +67,14 @@ Public Class clsADSC
 
                 Case Else
 
-                    log.addlog(String.Format("Unknown ADSC source: {0}", source), clsLog.Level.ERROR, fp)
+                    log.addlog(String.Format("Unknown ADSC source: {0}", source), clsLog.Level.ERROR, _module)
                     Return False
 
             End Select
 
 
         Catch ex As Exception
-            log.addlog(String.Format("Unable to process request ({0}->{1}): " & ex.ToString, request, source), clsLog.Level.FATAL, fp)
+            log.addlog(String.Format("Unable to process request ({0}->{1}): " & ex.ToString, request, source), clsLog.Level.FATAL, _module)
             Return False
         End Try
 
@@ -113,14 +113,14 @@ Public Class clsADSC
                     Select Case command
 
                         Case "enable"
-                            log.addlog("Enabling ADSC...", clsLog.Level.INFO, fp)
+                            log.addlog("Enabling ADSC...", clsLog.Level.INFO, _module)
                             If enableADSC() Then
                                 Return "ENABLED " & (Me.Timer1.Interval.ToString / 1000) & " SEC"
                             Else
                                 Return "ERROR"
                             End If
                         Case "disable"
-                            log.addlog("Disabling ADSC...", clsLog.Level.INFO, fp)
+                            log.addlog("Disabling ADSC...", clsLog.Level.INFO, _module)
                             If disableADSC() Then
                                 Return "DISABLED"
                             Else
@@ -133,25 +133,25 @@ Public Class clsADSC
                             Return str
                         Case Else
                             Dim i As String = "Invalid ADSC commmand: " & command
-                            log.addlog(i, clsLog.Level.WARN, fp)
+                            log.addlog(i, clsLog.Level.WARN, _module)
                             Return i
                     End Select
 
 
                 Case 1
-                    log.addlog("Could not process request, FS in pause or slew ... : " & _query, clsLog.Level.ERROR, fp)
+                    log.addlog("Could not process request, FS in pause or slew ... : " & _query, clsLog.Level.ERROR, _module)
                     Return "FS      IN PAUSE"
                 Case 2
-                    log.addlog("Could not process request, FS not found... : " & _query, clsLog.Level.ERROR, fp)
+                    log.addlog("Could not process request, FS not found... : " & _query, clsLog.Level.ERROR, _module)
                     Return "FS NOT  RUNNING"
                 Case Else
-                    log.addlog("UNKNOWN ERROR: " & _query, clsLog.Level.ERROR, fp)
+                    log.addlog("UNKNOWN ERROR: " & _query, clsLog.Level.ERROR, _module)
                     Return "UNKNOWN ERROR"
             End Select
 
         Catch ex As Exception
             Dim i As String = "Cannot process request."
-            handleException(ex, fp, "processHTTRequest: " & i)
+            handleException(ex, _module, "processHTTRequest: " & i)
             Return i
         End Try
 
@@ -176,13 +176,13 @@ Public Class clsADSC
                 ms_timer = 600 * MS_PER_SEC
             End If
 
-            log.addlog("Setting ADSC Timer interval: " & ms_timer / MS_PER_SEC & " Seconds", clsLog.Level.DEBUG, fp)
+            log.addlog("Setting ADSC Timer interval: " & ms_timer / MS_PER_SEC & " Seconds", clsLog.Level.DEBUG, _module)
             Info.interval = ms_timer / MS_PER_SEC
 
             Return ms_timer
 
         Catch ex As Exception
-            handleException(ex, fp, "ADSCInterval: Cannot set timer interval.")
+            handleException(ex, _module, "ADSCInterval: Cannot set timer interval.")
             Return 0
         End Try
 
@@ -197,20 +197,20 @@ Public Class clsADSC
 
         Try
             If Timer1.Enabled Then
-                log.addlog("ADS-C Timer enabled: " & Timer1.Interval.ToString, clsLog.Level.DEBUG, fp)
+                log.addlog("ADS-C Timer enabled: " & Timer1.Interval.ToString, clsLog.Level.DEBUG, _module)
 
                 sendADSC()
 
                 Return True
 
             Else
-                log.addlog("Error enabling ADSC Timer.", clsLog.Level.ERROR, fp)
+                log.addlog("Error enabling ADSC Timer.", clsLog.Level.ERROR, _module)
                 Return False
             End If
 
 
         Catch ex As Exception
-            handleException(ex, fp, "enableADSC: Error enabling ADS-C")
+            handleException(ex, _module, "enableADSC: Error enabling ADS-C")
             Return False
         End Try
 
@@ -227,21 +227,21 @@ Public Class clsADSC
 
             If Timer1.Enabled = False Then
 
-                log.addlog("ADS-C Timer disabled", clsLog.Level.DEBUG, fp)
+                log.addlog("ADS-C Timer disabled", clsLog.Level.DEBUG, _module)
 
                 Info.enabled = False
 
                 Return True
 
             Else
-                log.addlog("Error disabling ADSC Timer.", clsLog.Level.ERROR, fp)
+                log.addlog("Error disabling ADSC Timer.", clsLog.Level.ERROR, _module)
                 Info.message = "ERROR DISABLING ADSC"
                 Return False
             End If
 
 
         Catch ex As Exception
-            handleException(ex, fp, "disableADSC: Error disabling ADS-C")
+            handleException(ex, _module, "disableADSC: Error disabling ADS-C")
             Return False
         End Try
 
@@ -268,7 +268,7 @@ Public Class clsADSC
 
 
         Catch ex As Exception
-            handleException(ex, fp, "processADSCMessage: Error processing ADS-C message")
+            handleException(ex, _module, "processADSCMessage: Error processing ADS-C message")
             Return False
         End Try
 
@@ -285,14 +285,14 @@ Public Class clsADSC
             If fs.Info.status = 0 Then
 
                 If fs.Airdata.onGround Then
-                    log.addlog("Unable to send ADSC message. Aircraft on ground. ", clsLog.Level.VERB, fp)
+                    log.addlog("Unable to send ADSC message. Aircraft on ground. ", clsLog.Level.VERB, _module)
                     Info.message = "AIRCRAFT ON GROUND"
                     Exit Sub
                 End If
 
                 m = ""
 
-                log.addlog("Creating ADSC message", clsLog.Level.DEBUG, fp)
+                log.addlog("Creating ADSC message", clsLog.Level.DEBUG, _module)
 
                 '**20131123 Changed to REPORT instead of POSITION REPORT.
                 ' otherwise, CALACARS will not parse ADSC reply
@@ -324,25 +324,25 @@ Public Class clsADSC
                 m &= " "
                 m &= "LVL"
 
-                log.addlog("ADSC message created: " & m, clsLog.Level.DEBUG, fp)
+                log.addlog("ADSC message created: " & m, clsLog.Level.DEBUG, _module)
 
 
                 If hoppie.hSendMessage("ads-c", m, _station) = False Then
-                    log.addlog("Error sending message back to Hoppie module", clsLog.Level.ERROR, fp)
+                    log.addlog("Error sending message back to Hoppie module", clsLog.Level.ERROR, _module)
                     Exit Sub
                 End If
 
 
             Else
 
-                log.addlog("Unable to create ADSC message: Fs not ready.", clsLog.Level.ERROR, fp)
+                log.addlog("Unable to create ADSC message: Fs not ready.", clsLog.Level.ERROR, _module)
                 Info.message = "FS NOT READY"
 
             End If
 
         Catch ex As Exception
 
-            handleException(ex, fp, "Unable to send ADS-C message")
+            handleException(ex, _module, "Unable to send ADS-C message")
 
         End Try
 

@@ -12,7 +12,7 @@ Namespace ProSimUtils
 
 Public Class clsATIS
     Inherits ProSimUtils.ProSimUtilsCore.ProSimUtilsService
-    Private hs As String = "ATIS"
+    Private _module As String = "ATIS"
     '   ATIS ENGINE
     Public templatePath As String = Application.StartupPath & "/templates/atis/"
 
@@ -83,7 +83,7 @@ Public Class clsATIS
             TEMPLATE.ENROUTE = templateSection(doc.Root.<enroute>)
             Return True
         Catch ex As Exception
-            mySYS.log.addlog("loadTemplate: Unable to load ATIS template (" & ICAO & ") -> " & ex.ToString, clsLog.Level.FATAL, hs)
+            mySYS.log.addlog("loadTemplate: Unable to load ATIS template (" & ICAO & ") -> " & ex.ToString, clsLog.Level.FATAL, _module)
             Return False
         End Try
     End Function
@@ -104,13 +104,13 @@ Public Class clsATIS
     Sub New()
         Try
             Info.status = mdlUtils.STATUS.FAIL
-            mySYS.log.addlog("Initializing ATIS module...", clsLog.Level.INFO, hs)
+            mySYS.log.addlog("Initializing ATIS module...", clsLog.Level.INFO, _module)
             ' Initializing base timers, scheduler and other variables
-            load(hs, 60)
+            load(_module, 60)
             Info.status = mdlUtils.STATUS.OK
             Info.engine = _INFO._engine.IDLE
         Catch ex As Exception
-            mySYS.log.addlog("Unable to initialize ATIS Module: " & ex.StackTrace.ToString, clsLog.Level.FATAL, hs)
+            mySYS.log.addlog("Unable to initialize ATIS Module: " & ex.StackTrace.ToString, clsLog.Level.FATAL, _module)
             Info.status = mdlUtils.STATUS.FAIL
             Info.engine = _INFO._engine.ERROR
         End Try
@@ -158,7 +158,7 @@ Public Class clsATIS
                     Return "INVALID COMMAND"
             End Select
         Catch ex As Exception
-            mySYS.log.addlog("Error Processing ATIS request: " & ex.ToString, clsLog.Level.FATAL, hs)
+            mySYS.log.addlog("Error Processing ATIS request: " & ex.ToString, clsLog.Level.FATAL, _module)
             Return "SERVICE ERROR"
         End Try
     End Function
@@ -171,7 +171,7 @@ Public Class clsATIS
             Next
             Return p
         Catch ex As Exception
-            mySYS.log.addlog("Decompose: " & ex.ToString, clsLog.Level.FATAL, hs)
+            mySYS.log.addlog("Decompose: " & ex.ToString, clsLog.Level.FATAL, _module)
             Return "ERROR"
         End Try
     End Function
@@ -183,7 +183,7 @@ Public Class clsATIS
             r = mySYS.WeatherService.getATIS(ICAO, customMetar).message
             Return r
         Catch ex As Exception
-            mySYS.log.addlog("compose: Unable to create ATIS for (" & ICAO & ") -> " & ex.ToString, clsLog.Level.FATAL, hs)
+            mySYS.log.addlog("compose: Unable to create ATIS for (" & ICAO & ") -> " & ex.ToString, clsLog.Level.FATAL, _module)
             Return "ERROR"
         End Try
     End Function

@@ -5,7 +5,7 @@ Imports System.Xml
 Namespace ProSimUtils
 Public Class clsStatus
     Public applicationMessages As Dictionary(Of Integer, ProSimUtilsCore.applicationMessage)
-    Private Shared wi As String = "STATUS"
+    Private Shared _module As String = "STATUS"
     Public messages As New _messages
     Public Sub New()
         'load messages file
@@ -17,7 +17,7 @@ Public Class clsStatus
     End Sub
     Public Function loadMessagesFile() As Boolean
         Try
-            mySYS.log.addlog("Loading Application messages...", clsLog.Level.INFO, wi)
+            mySYS.log.addlog("Loading Application messages...", clsLog.Level.INFO, _module)
             Dim strMessagesFile As String = System.Windows.Forms.Application.StartupPath & "\config\ApplicationMessages.xml"
             If fileExists(strMessagesFile) Then
                 Dim strMessages As String = System.IO.File.ReadAllText(strMessagesFile)
@@ -40,15 +40,15 @@ Public Class clsStatus
 
                 Next
 
-                mySYS.log.addlog("...done!", clsLog.Level.INFO, wi)
+                mySYS.log.addlog("...done!", clsLog.Level.INFO, _module)
                 Return True
             Else
-                mySYS.log.addlog("Messages File not found!", clsLog.Level.ERROR, wi)
+                mySYS.log.addlog("Messages File not found!", clsLog.Level.ERROR, _module)
                 Return False
             End If
 
         Catch ex As Exception
-            mySYS.log.addlog("Unable to load Messages file: " & ex.ToString, clsLog.Level.FATAL, wi)
+            mySYS.log.addlog("Unable to load Messages file: " & ex.ToString, clsLog.Level.FATAL, _module)
             Return False
         End Try
     End Function
