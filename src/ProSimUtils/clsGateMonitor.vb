@@ -531,7 +531,6 @@ Public Class clsGateMonitor
         End Try
     End Function
 
-    '#23 - Gatemonitor Integration
     Public Shared Function load(ByVal request As Uri) As String
         If IsNothing(dictionary) Then
             dictionary = New Dictionary(Of String, String)
