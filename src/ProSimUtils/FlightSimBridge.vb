@@ -867,7 +867,7 @@ Partial Public Class FlightSimBridge
                     Return Int(value)
                 End Function
             End Structure
-            Public Structure EmptyWeight2
+            Public Structure EmptyWeight
                 Public value As Integer
                 Public Function toKg() As Integer
                     Return Int(value * 0.453592)
@@ -897,7 +897,7 @@ Partial Public Class FlightSimBridge
 
             Public PAYLOAD As _payload
             Public ZFW As ZeroFuelWeight
-            Public EW As EmptyWeight2
+            Public EW As EmptyWeight
             Public GW As GrossWeight
             Public FUEL As FuelWeight
         End Structure
