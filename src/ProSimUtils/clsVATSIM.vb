@@ -384,7 +384,7 @@ Public Class clsVATSIM
         Dim sourcename As String = config.valueOf("VATSIM.ClientName").ToUpper
         Dim logname As String = "VATSIM." & sourcename
         Dim connectedtoclient As Boolean = False
-        Dim stillrunning As Boolean = False
+        Dim notRunningLogged As Boolean = False
         Public rtbPreviousDialog As New RichTextBox
         Public rtbCurrentDialog As New RichTextBox
         Public firstTimeConnected As Boolean = True
@@ -485,9 +485,9 @@ Public Class clsVATSIM
                 End Select
             Next
             If pid = -1 Then
-                If Not stillrunning Then
+                If Not notRunningLogged Then
                     log.addlog(sourcename & " not running!", clsLog.Level.ERROR, logname)
-                    stillrunning = True
+                    notRunningLogged = True
                     connectedtoclient = False
                 End If
                 Info.status = 2
@@ -508,7 +508,7 @@ Public Class clsVATSIM
                         Else
                             log.addlog(sourcename & " FOUND: " & vclient.Value, clsLog.Level.INFO, logname)
                             Info.version = vclient.Value
-                            stillrunning = False
+                            notRunningLogged = False
                             connectedtoclient = True
                             Exit For
                         End If
@@ -520,7 +520,7 @@ Public Class clsVATSIM
                         Else
                             log.addlog(sourcename & " FOUND: " & vclient.Value, clsLog.Level.INFO, logname)
                             Info.version = vclient.Value
-                            stillrunning = False
+                            notRunningLogged = False
                             connectedtoclient = True
                             Exit For
                         End If
@@ -532,7 +532,7 @@ Public Class clsVATSIM
                             Else
                                 log.addlog(sourcename & " FOUND: " & vclient.Value, clsLog.Level.INFO, logname)
                                 Info.version = vclient.Value
-                                stillrunning = False
+                                notRunningLogged = False
                                 connectedtoclient = True
                                 Exit For
                             End If
