@@ -325,7 +325,7 @@ Public Class clsGateMonitor
 
                             If result("result") = "true" Then
                                 Dim data As New Dictionary(Of String, String)
-                                data.Add("status", 80)
+                                data.Add("status", clsStatus.GateStatus.MESSAGECHANGED)
                                 data.Add("gateMessage", result("text"))
 
                                 If write(data, dataType.MESSAGE) Then
@@ -347,7 +347,7 @@ Public Class clsGateMonitor
 
                             If result("result") = "true" Then
                                 Dim data As New Dictionary(Of String, String)
-                                data.Add("status", 90)
+                                data.Add("status", clsStatus.GateStatus.MARQUEECHANGED)
                                 data.Add("marquee", result("text"))
 
                                 If write(data, dataType.MARQUEE) Then
@@ -449,7 +449,7 @@ Public Class clsGateMonitor
         Try
 
             'set default status to no flights (status = 0)
-            If Not data.ContainsKey("status") Then data.Add("status", 0)
+            If Not data.ContainsKey("status") Then data.Add("status", clsStatus.GateStatus.NOFLIGHT)
 
             'composite data.xml file location
             Dim dataXMLFile As String = Application.StartupPath & "\www\gatemonitor\data.xml"
@@ -506,7 +506,7 @@ Public Class clsGateMonitor
                     If config.hx("GateMonitor.Mode") = "AUTO" Then
                         writeXML(xmlRoot, "status", data("status"))
                     Else
-                        writeXML(xmlRoot, "status", 0)
+                        writeXML(xmlRoot, "status", clsStatus.GateStatus.NOFLIGHT)
                     End If
 
 
