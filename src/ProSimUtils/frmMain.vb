@@ -740,7 +740,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub Timer_1second(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2Seconds.Tick
+    Private Sub Timer2Seconds_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2Seconds.Tick
         Try
             If mySYS.config.hx("IVAO.IVAPEnabled") Then
                 mySYS.IVAO.IVAP.GetIVAPHandles()
@@ -769,7 +769,7 @@ Partial Public Class frmMain
         frmConfig.Show()
     End Sub
 
-    Private Sub ImportACARSFilesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InstallACARSFilesToolStripMenuItem.Click
+    Private Sub InstallACARSFilesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InstallACARSFilesToolStripMenuItem.Click
         AcarsInstaller.InstallAcars()
     End Sub
 
@@ -817,7 +817,7 @@ Partial Public Class frmMain
     End Sub
 
 
-    Private Sub OpenradToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenToolStripMenuItem.Click
+    Private Sub OpenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenToolStripMenuItem.Click
         Try
             Process.Start("http://127.0.0.1:" & mySYS.config.hx("General.WWWPort") & "/message?command=list")
         Catch ex As Exception
@@ -911,7 +911,7 @@ Partial Public Class frmMain
         frmDocumentationHelp.ShowDialog()
     End Sub
 
-    Private Sub VisitWebPageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DocumentationToolStripMenuItem.Click
+    Private Sub DocumentationToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DocumentationToolStripMenuItem.Click
         Try
             Process.Start("http://acarsweb.example/prosimutils/documentation")
         Catch ex As Exception
