@@ -135,7 +135,7 @@ Public Class frmNavdataMOD
 
     Private Delegate Sub ProgressHandler(ByVal p0 As Integer)
 
-    Private Sub LoadAirports(ByVal p0 As Integer) Handles Me.UpdateProgressBar
+    Private Sub frmNavdataMOD_UpdateProgressBar(ByVal p0 As Integer) Handles Me.UpdateProgressBar
 
         If Me.ProgressBar1.InvokeRequired Then
             Me.Invoke(New MethodInvoker(Sub()
