@@ -139,7 +139,7 @@ Module TimeFormatter
         Try
             Dim h As Integer = delta \ 60
             Dim m As Integer = delta Mod 60
-            Return CInt(h * 100 + m)
+            Return h * 100 + m
         Catch ex As Exception
             mySYS.log.addlog(ex.ToString, clsLog.Level.FATAL, UnitConverter._unitsTag)
             Return Nothing

@@ -52,7 +52,7 @@ Public Class CabinInterface
                     Dim err As Boolean = False
 
                     'data.state[0] = off, 1!0 = on
-                    Dim state As Boolean = CBool(If(dreq("state") = "0", 0, 1))
+                    Dim state As Boolean = dreq("state") <> "0"
                     Select Case dreq("element").ToLower()
                         Case Is = "enabled" : dt.Enabled = state
                         Case Is = "nosmoke" : dt.NoSmoke = state
@@ -116,10 +116,10 @@ Public Class CabinInterface
                 Case Is = "update"
                     Dim dreq As Dictionary(Of String, String) = validateHTTPRequest(request, {}, True, True)
                     Dim res2 As New ProfileSettings
-                    If dreq.ContainsKey("ENABLED") Then res2.Enabled = CBool(If(dreq("ENABLED") = "0", 0, 1)) Else res2.Enabled = Nothing
-                    If dreq.ContainsKey("NOSMOKE") Then res2.NoSmoke = CBool(If(dreq("NOSMOKE") = "0", 0, 1)) Else res2.NoSmoke = Nothing
-                    If dreq.ContainsKey("SEATBELT") Then res2.SeatBelt = CBool(If(dreq("SEATBELT") = "0", 0, 1)) Else res2.SeatBelt = Nothing
-                    If dreq.ContainsKey("DEVICESOFF") Then res2.DevicesOff = CBool(If(dreq("DEVICESOFF") = "0", 0, 1)) Else res2.DevicesOff = Nothing
+                    If dreq.ContainsKey("ENABLED") Then res2.Enabled = dreq("ENABLED") <> "0" Else res2.Enabled = Nothing
+                    If dreq.ContainsKey("NOSMOKE") Then res2.NoSmoke = dreq("NOSMOKE") <> "0" Else res2.NoSmoke = Nothing
+                    If dreq.ContainsKey("SEATBELT") Then res2.SeatBelt = dreq("SEATBELT") <> "0" Else res2.SeatBelt = Nothing
+                    If dreq.ContainsKey("DEVICESOFF") Then res2.DevicesOff = dreq("DEVICESOFF") <> "0" Else res2.DevicesOff = Nothing
 
                     If dreq("result") = "true" Then
                         If updateData(res2) = True Then

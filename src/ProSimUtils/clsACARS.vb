@@ -299,7 +299,7 @@ Partial Public Class clsACARS
                     'ENGINES
                     Dim engNode As System.Xml.XmlNode = xmlRoot.SelectSingleNode("/root/answer/aircraft/engineState")
                     oldEvent = engines
-                    engines = If(engNode.Attributes("engine1").InnerText = "On" Or engNode.Attributes("engine2").InnerText = "On", True, False)
+                    engines = engNode.Attributes("engine1").InnerText = "On" Or engNode.Attributes("engine2").InnerText = "On"
                     If oldEvent <> engines Then mySYS.log.addlog("ENGINES STATE CHANGE: " & CStr(engines), clsLog.Level.DEBUG, _module)
                     'LANDING GEAR
                     Dim gearNode As System.Xml.XmlNode = xmlRoot.SelectSingleNode("/root/answer/aircraft/gear")

@@ -159,7 +159,7 @@ Public Class clsLandPerformance
     Public Sub New(LInfo As clsTOPCAT.LInfo)
         Me._LInfo = LInfo
         myAircraft = mySYS.TOPCAT.myAircraft
-        clsLandPerformance._THISISKG = If(mySYS.config.settings("TOPCAT.WeightUnits") = "KG", True, False)
+        clsLandPerformance._THISISKG = mySYS.config.settings("TOPCAT.WeightUnits") = "KG"
 
     End Sub
     ''' <summary>

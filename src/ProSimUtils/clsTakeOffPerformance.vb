@@ -26,7 +26,7 @@ Public Class clsTakeOffPerformance
     Public Sub New(ByVal toInfo As clsTOPCAT.TOInfo)
         Me.toInfo = toInfo
         myAircraft = mySYS.TOPCAT.myAircraft
-        isKG = If(mySYS.config.hx("TOPCAT.WeightUnits") = "KG", True, False)
+        isKG = mySYS.config.hx("TOPCAT.WeightUnits") = "KG"
     End Sub
     Public Function takeOffTpl(ByVal data As String) As String
         Try

@@ -268,7 +268,7 @@ ErrHandler:
 
                 'special element: trim
             Case "trim"
-                blnTrim = If(Regex.Replace(value, "\s", "").ToString.Length = 0, True, False)
+                blnTrim = Regex.Replace(value, "\s", "").Length = 0
                 If blnTrim Then
                     resultString = Nothing
                     mySYS.log.addlog(String.Format("Trimming..."), clsLog.Level.DEBUG, ModuleName)
