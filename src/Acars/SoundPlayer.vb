@@ -85,6 +85,8 @@ Module SoundPlayer
                 soundID = "mike"
             End If
             Dim reqParam As New Specialized.NameValueCollection()
+            reqParam.Add("voice", soundID)
+            reqParam.Add("txt", url)
             Dim responseArray As Byte() = client.UploadValues("http://204.178.9.51/tts/cgi-bin/nph-nvttsdemo", "POST", reqParam)
             Dim responseString As String = Encoding.UTF8.GetString(responseArray)
             Dim r As Match = Regex.Match(responseString, "/tts/speech\b(.*?).wav", RegexOptions.IgnoreCase)
