@@ -378,10 +378,9 @@ Public Class clsHoppie
                     Case "telex"
                         mySYS.log.addlog("TELEX message received: " & message, clsLog.Level.INFO, Me.logName)
                         '//Upload messages
-                        Dim method As Boolean = True
+                        Dim method As String = "PULL"
                         Select Case method
                             Case "PULL"
-                            Case True
                                 getHTML("http://" & mySYS.config.hx("ProSim737.IPAddress") & ":" & mySYS.config.hx("ProSim737.Port") & "/xml?query=acars&type=uplink&message=HOPPIE MSG&content=" & Me.extractPayload(message), True)
                             Case "PUSH ACARS"
                                 '//NOT Yet implemented
