@@ -105,7 +105,7 @@ Public Class CpdlcService
 
         Catch ex As Exception
             mySYS.log.addlog("Unable to start CPDLC service: " + ex.ToString(), clsLog.Level.FATAL, LogSection)
-            Me.serviceTimer.Dispose()
+            If Not IsNothing(Me.serviceTimer) Then Me.serviceTimer.Dispose()
             Me.Info.status = STATUS.FAIL
             Me.Info.message = "UNABLE TO START"
         End Try
