@@ -111,7 +111,11 @@ Public Module mdlUtils
 
     Public Function isConnected() As Boolean
         '//Returns whether or not we are connected to the specified address
-        Return My.Computer.Network.Ping("www.google.com")
+        Try
+            Return My.Computer.Network.Ping("www.google.com")
+        Catch ex As Exception
+            Return False
+        End Try
     End Function
 
     Public Sub setLabelStatusColor(ByVal _label As Object, ByVal status As Integer, Optional ByRef _icon As PictureBox = Nothing)
@@ -147,12 +151,12 @@ Public Module mdlUtils
         Return output.ToString()
     End Function
 
-    Public Function StringToHex(ByRef Data As String) As String
+    Public Function StringToHex(ByVal Data As String) As String
 
         Dim result As String
         result = ""
         While Data.Length > 0
-            Dim tmp As String = Hex(Asc(Data.Substring(0, 1).ToString()))
+            Dim tmp As String = Hex(Asc(Data.Substring(0, 1).ToString())).PadLeft(2, "0"c)
             Data = Data.Substring(1, Data.Length - 1)
             result = result + tmp
         End While
@@ -370,7 +374,7 @@ Public Module mdlUtils
 
     Public Function IsEmail(ByVal email As String) As Boolean
         ' CONSTANT STRINGS FOR VALIDATION
-        Static REGEXP_IS_EMAIL As New Regex("^[_a-z0-9-]+(.[a-z0-9-]+)@[a-z0-9-]+(.[a-z0-9-]+)*(.[a-z]{2,4})$")
+        Static REGEXP_IS_EMAIL As New Regex("^[_a-z0-9-]+(\.[a-z0-9-]+)*@[a-z0-9-]+(\.[a-z0-9-]+)*(\.[a-z]{2,4})$", RegexOptions.IgnoreCase)
         Return REGEXP_IS_EMAIL.IsMatch(email)
     End Function
 
