@@ -50,6 +50,7 @@ Public Class PlannerFixture
                    <From><%= from %></From><To><%= [to] %></To>
                    <STD><%= std.ToString("yyyy-MM-dd HH:mm") %></STD><STA><%= std.AddHours(1).ToString("yyyy-MM-dd HH:mm") %></STA>
                    <FuelPolicy>STD</FuelPolicy><ZFW><%= zfw %></ZFW><TOW><%= tow %></TOW>
+                   <Alternate>LPPR</Alternate><Alternate>LPMA</Alternate><Pax>150</Pax><Alternate>LEVC</Alternate>
                    <ATC>(FPL-TAP<%= number %>-IS -B738/M -<%= from %>1000 -N0430F240 <%= route %> -<%= [to] %>0100)</ATC>
                    <Route><PFPXRoute><General><ATC><%= route %></ATC></General></PFPXRoute></Route>
                    <Release><%= String.Join(vbTab, "FUEL PLAN (KG)", "STD", "", "") & vbLf & String.Join(vbTab, "TRIP", [to], "2500", "0100") %></Release>
@@ -123,16 +124,26 @@ Public Class PlannerTests
         Assert.Contains("PFPX.FLIGHT.RELEASE.FUELPLAN.TRIP.FUEL => 2500", vars)
         Assert.Contains("PFPX.FLIGHT.FUEL_POLICY.ContingencyPercent => 5", vars)
         Assert.Contains("PFPX.FLIGHT.ROUTE.INITFL => 240", vars)
+        Assert.Contains("PFPX.FLIGHT.ALTERNATE.2 => LEVC", vars)
 
         Assert.Equal("0LPFR VFA UN870 ESP LPPT", program.HttpGet("/pfpx?command=getroute&flightid=TAP1902"))
         program.HttpGet("/pfpx?command=acceptroute")
         Assert.NotNull(program.WaitForReceived("SIM route loaded: LPFR VFA UN870 ESP LPPT"))
+        Assert.Equal("Route for Flight XYZ999 not found", program.HttpGet("/pfpx?command=getroute&flightid=XYZ999"))
 
         program.HttpGet("/pfpx?command=template&flightid=TAP1902&template=pfpx.ofp.txt&name=ofp")
         Dim ofp = program.WaitForReceived("SIM uplink message.uplink.ofp: ")
         Assert.NotNull(ofp)
         Assert.Contains("TAP1902 LPFR-LPPT", ofp)
         Assert.Contains("TRIP 2500 0100", ofp)
+        'a template saved with line feeds alone and a number in an output value; a template in a format other than txt
+        Dim templates = Path.Combine(program.Folder, "templates")
+        File.WriteAllText(Path.Combine(templates, "lf.txt"), "<template format=""txt""/>" & vbLf & "ZFW ${PFPX.FLIGHT.ZFW} X2 <output value=""PFPX.FLIGHT.ZFW*2""/>" & vbLf)
+        program.HttpGet("/pfpx?command=template&flightid=TAP1902&template=lf.txt&name=ofp")
+        Assert.NotNull(program.WaitForReceived("ZFW 51000 X2 102000"))
+        File.WriteAllText(Path.Combine(templates, "text.txt"), "<template format=""text""/>" & vbCrLf & "<caption text=""PLAIN""/>")
+        program.HttpGet("/pfpx?command=template&flightid=TAP1902&template=text.txt&name=ofp")
+        Assert.NotNull(program.WaitForReceived("PLAIN"))
 
         Assert.Equal("OK", program.HttpGet("/pfpx?command=ack"))
         Assert.Equal("COMMAND INVALID", program.HttpGet("/pfpx?command=nothing"))

@@ -546,7 +546,7 @@ Public Class PfpxService
         Try
             Dim newVar As String = ""
 
-            Dim lastVarName As String = pfpxVars.Last.Key
+            Dim lastVarName As String = pfpxVars.Keys.Last(Function(k) k = parentName OrElse System.Text.RegularExpressions.Regex.IsMatch(k, "^" & System.Text.RegularExpressions.Regex.Escape(parentName) & "\.\d+$"))
 
             Dim pattern As String = "(\.\d+)$"
             Dim m2 As String = System.Text.RegularExpressions.Regex.Match(lastVarName, pattern).ToString()
@@ -905,6 +905,8 @@ Public Class PfpxService
                 Else
                     Return String.Format("Route for Flight {0} not found", FlightID)
                 End If
+            Else
+                Return String.Format("Route for Flight {0} not found", FlightID)
             End If
 
             If pfpxVars.ContainsKey("PFPX.FLIGHT.ROUTE.PFPXROUTE.ORIGIN.SID") Then loadedRoute = System.Text.RegularExpressions.Regex.Replace(loadedRoute, pfpxVars("PFPX.FLIGHT.ROUTE.PFPXROUTE.ORIGIN.SID"), "")

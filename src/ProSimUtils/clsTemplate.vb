@@ -53,7 +53,7 @@ Public Class clsTemplate
         Try
             mySYS.log.addlog("Processing template...", clsLog.Level.DEBUG, ModuleName)
             'remove sub-elements
-            element = templateString.Split(vbCrLf)(0).Trim
+            element = templateString.Split(vbLf)(0).Trim
             Dim tplElement As XElement = XElement.Parse(element)
 
             'Ddtermine Format
@@ -113,7 +113,7 @@ Public Class clsTemplate
             Next
 
             'process other elements:
-            If Regex.Matches(mOutput, mRegElement, RegexOptions.IgnoreCase).Count > 0 And mFormat <> "raw" Then
+            If Regex.Matches(mOutput, mRegElement, RegexOptions.IgnoreCase).Count > 0 And mFormat = "txt" Then
                 mySYS.log.addlog("Recursive Call", clsLog.Level.DEBUG, ModuleName)
                 mOutput = processElement()
             End If
@@ -364,7 +364,7 @@ ErrHandler:
                 Dim opMatch As Match = Regex.Match(varstring, mRegOpperators)
                 Dim args As MatchCollection = Regex.Matches(varstring, mRegArguments)
                 For Each arg As Match In args
-                    varstring = Regex.Replace(varstring, arg.Value, doProcessVar(arg.Value))
+                    If Not IsNumeric(arg.Value) Then varstring = Regex.Replace(varstring, arg.Value, doProcessVar(arg.Value))
                 Next
 
                 If opMatch.Success Then
