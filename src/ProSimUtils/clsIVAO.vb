@@ -16,53 +16,6 @@ Public Class clsIVAO
     Public IVAP As clsIVAP
     Private ReadOnly whazzupLock As New Object
 
-    Private Function getClosestStations() As Boolean
-        Try
-            Dim comma As String = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
-            Dim fileStatusTXT = temp & "\ivao.whazzup.txt"
-
-            ClosestStations.Clear()
-            ClosestStations.Add("UNICOM", {122.8})
-
-            Dim rDistance As New Generic.Dictionary(Of String, Integer)
-            rDistance.Add("DEL", 10)
-            rDistance.Add("GND", 10)
-            rDistance.Add("TWR", 20)
-            rDistance.Add("APP", 200)
-            rDistance.Add("DEP", 200)
-            rDistance.Add("CTR", 500)
-
-            Dim sExpr As String = "^([A-Z]{2,4})_(\w+_)?(DEL|GND|TWR|APP|DEP|CTR)"
-            If fileExists(fileStatusTXT) Then
-                Dim lines() As String
-                SyncLock whazzupLock
-                    lines = IO.File.ReadAllLines(fileStatusTXT)
-                End SyncLock
-                For Each line In lines
-                    Dim m As Match = Regex.Match(line, sExpr, RegexOptions.Singleline)
-                    If m.Success Then
-                        Dim atc() As String = line.Split(":")
-                        If atc(3) = "ATC" Then
-                            Dim distance As Double = Acars.AviationFormulas.GreatCircleDistance(atc(5).Replace(".", comma), atc(6).Replace(".", comma), fs.Airdata.lat.Replace(".", comma), fs.Airdata.lon.Replace(".", comma), Acars.AviationFormulas.DistanceUnit.NauticalMiles)
-                            log.addlog("ONLINE STATION: " & atc(0) & " | " & atc(5) & "|" & atc(6) & " => " & distance, clsLog.Level.DEBUG, _name)
-                            If distance < rDistance(m.Groups(3).Value) Then
-                                ClosestStations.Add(m.Groups(0).Value.Replace("_", "."), {atc(4)})
-                            End If
-                        End If
-                    End If
-                Next
-                log.addlog(String.Format("Found {0} closest station out of {1} online stations", ClosestStations.Count - 1, lines.Count), clsLog.Level.DEBUG, _name)
-                Return True
-            Else
-                log.addlog("getClosestStations: temp whazzup file not found", clsLog.Level.FATAL, _name)
-                Return False
-            End If
-        Catch ex As Exception
-            log.addlog("getClosestStations: " & ex.ToString, clsLog.Level.FATAL, _name)
-            Return False
-        End Try
-    End Function
-
     Public Structure _INFO
         Public status As STATUS
         Public message As String
@@ -330,7 +283,7 @@ Public Class clsIVAO
             Thread.Sleep(2000)
             If Info.status = STATUS.OK Then loadWhazzupFile()
             Thread.Sleep(5000)
-            If fs.Info.status = 0 And config.hx("CPDLC.Source") = "IVAO" Then getClosestStations()
+            If fs.Info.status = 0 And config.hx("CPDLC.Source") = "IVAO" Then clsVATSIM.getClosestStations(ClosestStations, temp & "\ivao.whazzup.txt", whazzupLock, _name)
         Catch ex As Exception
             log.addlog(ex.ToString, clsLog.Level.FATAL, _name)
             Exit Sub

@@ -20,10 +20,9 @@ Public Class clsVATSIM
     Public vPilot As clsvPilot
     Private ReadOnly whazzupLock As New Object
 
-    Private Function getClosestStations() As Boolean
+    Friend Shared Function getClosestStations(ClosestStations As Generic.Dictionary(Of String, String()), fileStatusTXT As String, whazzupLock As Object, _name As String) As Boolean
         Try
             Dim comma As String = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
-            Dim fileStatusTXT = temp & "\vatsim.whazzup.txt"
 
             ClosestStations.Clear()
             ClosestStations.Add("UNICOM", {122.8})
@@ -373,7 +372,7 @@ Public Class clsVATSIM
             Thread.Sleep(2000)
             loadWhazzupFile()
             Thread.Sleep(5000)
-            If fs.Info.status = 0 And config.valueOf("CPDLC.Source") = "VATSIM" Then getClosestStations()
+            If fs.Info.status = 0 And config.valueOf("CPDLC.Source") = "VATSIM" Then getClosestStations(ClosestStations, temp & "\vatsim.whazzup.txt", whazzupLock, _name)
         Catch ex As Exception
             log.addlog(ex.ToString, clsLog.Level.FATAL, _name)
             Exit Sub
